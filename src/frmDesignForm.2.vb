@@ -73,6 +73,39 @@ Partial Friend Class frmDesignForm
             Return
         End If
     End Sub
+
+    ''' <summary>
+    ''' Keeps the edit info of a control under its current name: a previous name moves its entry to
+    ''' the current one, or drops it when there is no current name (a removal). Where the edit-info
+    ''' grid exists it then shows the current control's entry: edit type, optional, default,
+    ''' Quick-Table code, name.
+    ''' </summary>
+    Private Sub tgEditInfo_Fill(ByVal psName As String, ByVal psPreviousName As String)
+        If Not mbEditInfoUse OrElse mdEditInfo Is Nothing Then Return
+
+        If Len(psPreviousName) AndAlso mdEditInfo.ContainsKey(psPreviousName) Then
+            Dim sInfo As String = mdEditInfo(psPreviousName)
+            mdEditInfo.Remove(psPreviousName)
+            If Len(psName) Then mdEditInfo(psName) = sInfo
+        End If
+
+        If tgEditInfo Is Nothing OrElse Len(psName) = 0 Then Return
+        Dim sItems() As String = (CvStr(mdEditInfo(psName), False) & "|||").Split("|"c)
+        Dim oTable As New DataTable
+        For Each sColumn As String In {"EditType", "Optional", "Default", "QTable", "Name"}
+            oTable.Columns.Add(sColumn)
+        Next
+        oTable.Rows.Add(sItems(0), sItems(1), sItems(2), sItems(3), psName)
+        tgEditInfo.SetDataBinding(oTable, "", True)
+    End Sub
+
+    ''' <summary>Writes the edit-info grid's row back as the named control's edit info.</summary>
+    Private Sub tgEditInfo_Update(ByVal psName As String)
+        If Not mbEditInfoUse OrElse mdEditInfo Is Nothing OrElse tgEditInfo Is Nothing OrElse Len(psName) = 0 Then Return
+        With tgEditInfo.Columns
+            mdEditInfo(psName) = .Item(0).Text & "|" & .Item(1).Text & "|" & .Item(2).Text & "|" & .Item(3).Text
+        End With
+    End Sub
 #End Region
 
 

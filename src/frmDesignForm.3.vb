@@ -29,7 +29,7 @@ Partial Friend Class frmDesignForm
         Dim ldDataControl As New Specialized.StringDictionary
         Dim loPropInfo As Reflection.PropertyInfo
         Dim loTypeConverter As TypeConverter
-        Dim lsDiagLog As New Text.StringBuilder
+        Dim lsDiagLog As New System.Text.StringBuilder
 
 
         'legge tutti gli attributi della property ritenuta valida
@@ -93,18 +93,18 @@ Partial Friend Class frmDesignForm
                 CType(mNavigator, System.Windows.Forms.TabControl).TabPages.Add(lo)
 
 
-            Case "wcsheader", "kryptonheader" : lo = mDesigner.CreateComponent(GetType(BpControls.DorvadexHeader), lsTemp)
+            Case "wcsheader", "kryptonheader", "dorvadexheader" : lo = mDesigner.CreateComponent(GetType(DORVADEX.DorvadexHeader), lsTemp)
             Case "groupbox" : lo = mDesigner.CreateComponent(GetType(System.Windows.Forms.GroupBox), lsTemp)
             Case "panel", "kryptonpanel" : lo = mDesigner.CreateComponent(GetType(System.Windows.Forms.Panel), lsTemp)
             Case "label", "kryptonlabel" : lo = mDesigner.CreateComponent(GetType(System.Windows.Forms.Label), lsTemp)
             Case "linklabel", "kryptonlinklabel" : lo = mDesigner.CreateComponent(GetType(System.Windows.Forms.LinkLabel), lsTemp)
-            Case "wcstextbox", "textbox", "kryptontextbox" : lo = mDesigner.CreateComponent(GetType(BpControls.DorvadexTextBox), lsTemp)
-            Case "combobox", "kryptoncombobox" : lo = mDesigner.CreateComponent(GetType(BpControls.DorvadexTextBox), lsTemp)
+            Case "wcstextbox", "textbox", "kryptontextbox", "dorvadextextbox" : lo = mDesigner.CreateComponent(GetType(DORVADEX.DorvadexTextBox), lsTemp)
+            Case "combobox", "kryptoncombobox" : lo = mDesigner.CreateComponent(GetType(DORVADEX.DorvadexTextBox), lsTemp)
             Case "checkbox", "kryptoncheckbox" : lo = mDesigner.CreateComponent(GetType(System.Windows.Forms.CheckBox), lsTemp)
             Case "radiobutton", "kryptonradiobutton" : lo = mDesigner.CreateComponent(GetType(System.Windows.Forms.RadioButton), lsTemp)
             Case "button", "kryptonbutton" : lo = mDesigner.CreateComponent(GetType(System.Windows.Forms.Button), lsTemp)
             Case "picturebox" : lo = mDesigner.CreateComponent(GetType(System.Windows.Forms.PictureBox), lsTemp)
-            Case "wcsmonthcalendar" : lo = mDesigner.CreateComponent(GetType(BpControls.DorvadexMonthCalendar), lsTemp)
+            Case "wcsmonthcalendar", "dorvadexmonthcalendar" : lo = mDesigner.CreateComponent(GetType(DORVADEX.DorvadexMonthCalendar), lsTemp)
         End Select
 
         Dim lsNameXml = lsTemp

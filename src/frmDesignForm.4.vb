@@ -158,7 +158,7 @@ Partial Friend Class frmDesignForm
          poWriter.WriteEndElement()
 
          ' The children of a DorvadexHeader are never written.
-         If lsControlTypeL = "wcsheader" Then
+         If lsControlTypeL = "wcsheader" OrElse lsControlTypeL = "dorvadexheader" Then
             pbWriteChildren = False
          End If
 

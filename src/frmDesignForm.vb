@@ -314,6 +314,107 @@ Partial Class frmDesignForm
   End Sub
 #End Region
 
+#Region " toolbars "
+  Private Sub stripMenu_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles stripMenu.ItemClicked
+    Dim sTag As String = CvStr(e.ClickedItem.Tag).ToLower
+    Try
+      Select Case sTag
+        Case "new" : NavigatorNew()
+        Case "addbymeta" : mDesignByMeta.ShowDialog(Me)
+        Case "fileopen" : NavigatorXmlLoad(True)
+        Case "filesave" : NavigatorXmlSave(True)
+        Case "systemformsave" : NavigatorXmlSave(False)
+        Case "customsave" : NavigatorXmlSave(False, True)
+        Case "scriptdialogform" : ScriptDialogForm()
+        Case "scripttext" : ScriptText()
+        Case "cut", "copy"
+          ' Only a cut makes the next paste remove the originals.
+          mbCopyPasteIsCut = (sTag = "cut")
+          ControlCopy()
+        Case "paste" : ControlPaste()
+        Case "delete" : ControlRemove()
+        Case "bringtofront" : menuService.GlobalInvoke(StandardCommands.BringToFront)
+        Case "sendtoback" : menuService.GlobalInvoke(StandardCommands.SendToBack)
+        Case "lockcontrols" : menuService.GlobalInvoke(StandardCommands.LockControls)
+        Case "taborder" : menuService.GlobalInvoke(StandardCommands.TabOrder)
+      End Select
+    Catch ex As Exception
+      ShowError(Me, ex.Message)
+    End Try
+  End Sub
+
+  ''' <summary>
+  ''' Adds the control that the tool names, of the class ControlXmlRead makes for it, into the
+  ''' selected page, group box or panel, else onto the selected page; a page goes to the navigator.
+  ''' </summary>
+  Private Sub stripTools_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles stripTools.ItemClicked
+    Dim sKey As String = Replace(CvStr(e.ClickedItem.Tag).ToLower, "wcs", "dorvadex")
+    If Not mdControlsForDefaults.ContainsKey(sKey) OrElse mNavigator Is Nothing Then Return
+    Try
+      Dim oControl As Control = CType(mDesigner.CreateComponent(mdControlsForDefaults(sKey).GetType), Control)
+      oControl.Text = oControl.Name
+      If TypeOf oControl Is TabPage Then
+        mNavigator.TabPages.Add(CType(oControl, TabPage))
+        mNavigator.SelectedTab = CType(oControl, TabPage)
+      Else
+        Dim selService As ISelectionService = DirectCast(serviceContainer.GetService(GetType(ISelectionService)), ISelectionService)
+        Dim oParent As Control = TryCast(selService.PrimarySelection, Control)
+        If Not (TypeOf oParent Is TabPage OrElse TypeOf oParent Is GroupBox OrElse TypeOf oParent Is Panel) Then
+          oParent = mNavigator.SelectedTab
+        End If
+        oControl.Parent = oParent
+        oControl.BringToFront()
+        selService.SetSelectedComponents(New Object() {oControl})
+      End If
+    Catch ex As Exception
+      ShowError(Me, ex.Message)
+    End Try
+  End Sub
+
+  Private Sub stripObjectEdit_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles stripObjectEdit.ItemClicked
+    Dim sTag As String = CvStr(e.ClickedItem.Tag)
+    Dim selService As ISelectionService = DirectCast(serviceContainer.GetService(GetType(ISelectionService)), ISelectionService)
+    Try
+      Select Case sTag.ToLower
+        Case ""
+        Case "blanktextbox"
+          For Each oControl As Object In selService.GetSelectedComponents
+            If TypeOf oControl Is TextBox Then TypeDescriptor.GetProperties(oControl)("Text").SetValue(oControl, "")
+          Next
+        Case "countobjects"
+          ' Every control of the layout: the navigator's pages and all that they hold.
+          Dim iCount As Integer = mdControls.Values.Where(Function(o) o IsNot mDForm AndAlso o IsNot mNavigator).Count
+          ShowMessageOk(Me, "Elementi nel layout: ", iCount.ToString)
+        Case Else
+          ' The other tags are the names of the standard commands for alignment, size and spacing.
+          Dim oCommand As FieldInfo = GetType(StandardCommands).GetField(sTag, BindingFlags.Public Or BindingFlags.Static Or BindingFlags.IgnoreCase)
+          If oCommand IsNot Nothing Then menuService.GlobalInvoke(CType(oCommand.GetValue(Nothing), CommandID))
+      End Select
+    Catch ex As Exception
+      ShowError(Me, ex.Message)
+    End Try
+  End Sub
+
+  ''' <summary>
+  ''' Picks the image of the selected PictureBox. The file goes into Tag, which ControlXmlWrite
+  ''' saves as ImageLocation, and is shown as ControlXmlRead shows it.
+  ''' </summary>
+  Private Sub cmdImageGet_Click(sender As Object, e As EventArgs) Handles cmdImageGet.Click
+    Dim oPicture As PictureBox = TryCast(propertyGrid1.SelectedObject, PictureBox)
+    If oPicture Is Nothing Then Return
+    Dim sFilename As String = DialogFileOpen(Me, "Immagine", "", "Immagini|*.png;*.jpg;*.jpeg;*.gif;*.bmp|Tutti i file (*.*)|*.*", "")
+    If Len(sFilename) = 0 Then Return
+    TypeDescriptor.GetProperties(oPicture)("Tag").SetValue(oPicture, sFilename)
+    oPicture.BackgroundImage = ImageFromFile(sFilename, -1, -1)
+  End Sub
+
+  Private Sub cmdNoFiltered_Click(sender As Object, e As EventArgs) Handles cmdNoFiltered.Click
+    propertyGrid1.BrowsableProperties = Nothing
+    propertyGrid1.HiddenProperties = Nothing
+    If propertyGrid1.SelectedObjects.Length = 1 Then propertyGrid1.SelectedObject = propertyGrid1.SelectedObject
+  End Sub
+#End Region
+
 #Region " onComponent "
   Private Sub mDesigner_ComponentAdded(sender As Object, e As ComponentEventArgs) Handles mDesigner.ComponentAdded
     Dim sName As String
