@@ -3,7 +3,7 @@
 '   design grid|form|unknown LayoutID FormName DataIndex [DbCustom]
 '   object
 '   save FormType
-Module Program
+Public Module Program
 
     <STAThread>
     Sub Main(ByVal args As String())
@@ -41,7 +41,7 @@ Module Program
     End Sub
 
     ''' <summary>A navigator with a page holding a label, a text box, a check box and a picture box.</summary>
-    Friend Function NavigatorExample() As DorvadexNavigator
+    Public Function NavigatorExample() As DorvadexNavigator
         Dim oNavigator As New DorvadexNavigator With {.Name = "tabBack", .Dock = DockStyle.Fill}
         Dim oPage As New TabPage With {.Name = "Page1", .Text = "Anagrafica"}
         oPage.Controls.Add(New Label With {.Name = "L_Surname", .Text = "Cognome", .Left = 10, .Top = 14})

@@ -274,8 +274,57 @@ Friend Class DesignerHost
   Public Function FilterProperties(ByVal component As IComponent, ByVal properties As IDictionary) As Boolean Implements ITypeDescriptorFilterService.FilterProperties
     Dim oFilter As IDesignerFilter = TryCast(GetDesigner(component), IDesignerFilter)
     If oFilter IsNot Nothing Then oFilter.PreFilterProperties(properties) : oFilter.PostFilterProperties(properties)
+    If properties.Contains("Name") Then properties("Name") = New NameProperty(CType(properties("Name"), PropertyDescriptor))
     Return True
   End Function
+
+  ''' <summary>A component's name as the property grid offers it, "(Name)"; setting it renames the component.</summary>
+  Private Class NameProperty
+    Inherits PropertyDescriptor
+    Private ReadOnly moName As PropertyDescriptor
+
+    Public Sub New(ByVal poName As PropertyDescriptor)
+      MyBase.New(poName, {BrowsableAttribute.Yes, New ParenthesizePropertyNameAttribute(True)})
+      moName = poName
+    End Sub
+
+    Public Overrides ReadOnly Property ComponentType As Type
+      Get
+        Return moName.ComponentType
+      End Get
+    End Property
+
+    Public Overrides ReadOnly Property IsReadOnly As Boolean
+      Get
+        Return moName.IsReadOnly
+      End Get
+    End Property
+
+    Public Overrides ReadOnly Property PropertyType As Type
+      Get
+        Return moName.PropertyType
+      End Get
+    End Property
+
+    Public Overrides Function CanResetValue(ByVal component As Object) As Boolean
+      Return False
+    End Function
+
+    Public Overrides Function GetValue(ByVal component As Object) As Object
+      Return moName.GetValue(component)
+    End Function
+
+    Public Overrides Sub ResetValue(ByVal component As Object)
+    End Sub
+
+    Public Overrides Sub SetValue(ByVal component As Object, ByVal value As Object)
+      moName.SetValue(component, value)
+    End Sub
+
+    Public Overrides Function ShouldSerializeValue(ByVal component As Object) As Boolean
+      Return False
+    End Function
+  End Class
 #End Region
 
   ''' <summary>A designed component's place in the host; setting Name renames it.</summary>

@@ -411,7 +411,8 @@ Partial Class frmDesignForm
   Private Sub cmdNoFiltered_Click(sender As Object, e As EventArgs) Handles cmdNoFiltered.Click
     propertyGrid1.BrowsableProperties = Nothing
     propertyGrid1.HiddenProperties = Nothing
-    If propertyGrid1.SelectedObjects.Length = 1 Then propertyGrid1.SelectedObject = propertyGrid1.SelectedObject
+    Dim oSelected As Object = propertyGrid1.SelectedObject
+    If propertyGrid1.SelectedObjects.Length = 1 Then propertyGrid1.SelectedObject = Nothing : propertyGrid1.SelectedObject = oSelected
   End Sub
 #End Region
 

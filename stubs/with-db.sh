@@ -117,6 +117,9 @@ say "database dbo loaded from ${#files[@]} file(s) in $sqldir"
 # --- the SQL Server stand-in --------------------------------------------------------------
 export DORVADEX_SQL_PORT=$port
 export DORVADEX_MARIADB="Server=$sock;Protocol=Unix;User ID=root;Database=dbo"
+# Mono scales a form whose font measures otherwise than on the machine that designed it (its
+# AutoScaleBaseSize); that would scale the designed layouts too, so the forms keep their sizes.
+export MONO_MWF_SCALING=disable
 export BPENGINE1_DBCONNECTION="Data Source=127.0.0.1,$DORVADEX_SQL_PORT;Initial Catalog=dbo;User ID=sa;Password=dorvadex;Encrypt=False"
 
 if port_open; then

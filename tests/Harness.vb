@@ -2,9 +2,13 @@
 <SetUpFixture>
 Public Class Harness
 
+    Private Shared moFault As Exception
+
     <OneTimeSetUp>
     Public Sub HostStart()
         App.MainForm = New Form With {.Width = 1280, .Height = 1024}
+        ' Mono ends the application on an exception in a window's message; a test fails on it instead.
+        AddHandler Application.ThreadException, Sub(s, e) moFault = e.Exception
     End Sub
 
     ''' <summary>Opens the form designer on a stored layout as DialogDesign does.</summary>
@@ -48,6 +52,7 @@ Public Class Harness
         GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
             .Invoke(oItem.Owner, {New ToolStripItemClickedEventArgs(oItem)})
         Application.DoEvents()
+        Answers.Clear()
     End Sub
 
     Public Shared Sub Answer(ByVal ParamArray poAnswers() As Object)
@@ -55,6 +60,41 @@ Public Class Harness
             Answers.Enqueue(oAnswer)
         Next
     End Sub
+
+    ''' <summary>Raises one of a control's own events, as the user's action raises it.</summary>
+    Public Shared Sub Raise(ByVal poControl As Object, ByVal psOnEvent As String)
+        poControl.GetType.GetMethod(psOnEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+            .Invoke(poControl, {EventArgs.Empty})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Sets a property of a designed control as the property grid or a drag sets it.</summary>
+    Public Shared Sub SetProperty(ByVal poControl As Object, ByVal psProperty As String, ByVal poValue As Object)
+        TypeDescriptor.GetProperties(poControl)(psProperty).SetValue(poControl, poValue)
+    End Sub
+
+    ''' <summary>Saves the designer's layout to a new file and reads it back as XML.</summary>
+    Friend Shared Function SavedXml(ByVal poDesigner As frmDesignForm) As XmlDocument
+        Dim sFile As String = Path.GetTempFileName
+        Click(poDesigner, "optFileSave", sFile)
+        Dim oXml As New XmlDocument
+        oXml.Load(sFile)
+        Return oXml
+    End Function
+
+    ''' <summary>The text of the script editor window that the last script command opened.</summary>
+    Public Shared Function ScriptShown() As String
+        Return Find(Of TextBox)(Newest(Of Form)(), "txtScript").Text
+    End Function
+
+    ''' <summary>The names of the properties that a property grid lists.</summary>
+    Public Shared Function GridShown(ByVal poGrid As PropertyGrid) As List(Of String)
+        Dim oItem As GridItem = poGrid.SelectedGridItem
+        Do While oItem.Parent IsNot Nothing
+            oItem = oItem.Parent
+        Loop
+        Return oItem.GridItems.Cast(Of GridItem).Select(Function(g) g.PropertyDescriptor.Name).ToList
+    End Function
 
     ''' <summary>The selection service of the surface that holds the control.</summary>
     Public Shared Function Selection(ByVal poControl As Control) As ISelectionService
@@ -92,6 +132,9 @@ Public Class Harness
         Answers.Clear()
         MessagesShown.Clear()
         Application.DoEvents()
+        Dim oFault As Exception = moFault
+        moFault = Nothing
+        If oFault IsNot Nothing Then Assert.Fail(oFault.ToString)
     End Sub
 
 End Class
