@@ -351,15 +351,16 @@ Public Class C1TrueDBGrid
         End Get
     End Property
 
-    ''' <summary>The row number of the current row; setting it makes that row current.</summary>
+    ''' <summary>The row number of the current row; setting it makes that row current and keeps the selection.</summary>
     <Browsable(False)>
     Public Property Bookmark As Integer
         Get
             Return If(moGrid.CurrentRow Is Nothing, -1, moGrid.CurrentRow.Index)
         End Get
         Set(value As Integer)
-            Dim oCell As DataGridViewCell = (From c As DataGridViewCell In moGrid.Rows(value).Cells Where c.Visible).FirstOrDefault
-            If oCell IsNot Nothing Then moGrid.CurrentCell = oCell
+            Dim lSelected As List(Of Integer) = SelectedRows
+            moGrid.CurrentCell = (From c As DataGridViewCell In moGrid.Rows(value).Cells Where c.Visible).FirstOrDefault
+            lSelected.ForEach(Sub(i) moGrid.Rows(i).Selected = True)
         End Set
     End Property
 
