@@ -170,6 +170,8 @@ Friend Class DesignerHost
   End Sub
 
   Public Sub OnComponentChanged(ByVal component As Object, ByVal member As MemberDescriptor, ByVal oldValue As Object, ByVal newValue As Object) Implements IComponentChangeService.OnComponentChanged
+    ' A moved or resized control's container is painted again, without the frames drawn on the way.
+    If TypeOf component Is Control AndAlso CType(component, Control).Parent IsNot Nothing Then CType(component, Control).Parent.Invalidate(True)
     RaiseEvent ComponentChanged(Me, New ComponentChangedEventArgs(component, member, oldValue, newValue))
   End Sub
 
@@ -444,7 +446,12 @@ Friend Class SelectionService
       mlSelected.Clear()
       mlSelected.AddRange(lComponents.Distinct)
     End If
-    If Not mlSelected.SequenceEqual(lBefore) Then RaiseEvent SelectionChanged(Me, EventArgs.Empty)
+    If mlSelected.SequenceEqual(lBefore) Then Return
+    ' The containers paint their controls' grab handles: they are painted again.
+    For Each oControl As Control In lBefore.Concat(mlSelected).OfType(Of Control).Where(Function(c) c.Parent IsNot Nothing)
+      oControl.Parent.Invalidate(True)
+    Next
+    RaiseEvent SelectionChanged(Me, EventArgs.Empty)
   End Sub
 End Class
 
@@ -549,9 +556,9 @@ End Class
 Friend Class NavigatorDesigner
   Inherits ControlDesigner
 
+  ''' <summary>Mono's designers pass the mouse message's point, in the navigator's client coordinates.</summary>
   Protected Overrides Function GetHitTest(ByVal point As Point) As Boolean
     Dim oNavigator As TabControl = CType(Control, TabControl)
-    Dim oPoint As Point = oNavigator.PointToClient(point)
-    Return Enumerable.Range(0, oNavigator.TabCount).Any(Function(i) oNavigator.GetTabRect(i).Contains(oPoint))
+    Return Enumerable.Range(0, oNavigator.TabCount).Any(Function(i) oNavigator.GetTabRect(i).Contains(point))
   End Function
 End Class

@@ -1,4 +1,5 @@
 Imports System.ComponentModel
+Imports System.ComponentModel.Design
 Imports System.Windows.Forms.Design
 Imports System.Windows.Forms.PropertyGridInternal
 
@@ -65,9 +66,24 @@ End Class
 Friend Class DorvadexPropertyGrid
   Inherits PropertyGrid
 
+  Private moChanges As IComponentChangeService
+
   Public Property BrowsableProperties As String()
   Public Property HiddenProperties As String()
   Public Property HiddenAttributes As Attribute()
+
+  ''' <summary>The grid shows again each change made to a designed component it shows (a drag, a command).</summary>
+  Protected Overrides Sub OnSelectedObjectsChanged(ByVal e As EventArgs)
+    If moChanges IsNot Nothing Then RemoveHandler moChanges.ComponentChanged, AddressOf Component_Changed
+    Dim oSite As ISite = If(TypeOf SelectedObject Is IComponent, CType(SelectedObject, IComponent).Site, Nothing)
+    moChanges = If(oSite Is Nothing, Nothing, TryCast(oSite.GetService(GetType(IComponentChangeService)), IComponentChangeService))
+    If moChanges IsNot Nothing Then AddHandler moChanges.ComponentChanged, AddressOf Component_Changed
+    MyBase.OnSelectedObjectsChanged(e)
+  End Sub
+
+  Private Sub Component_Changed(ByVal sender As Object, ByVal e As ComponentChangedEventArgs)
+    If SelectedObjects.Contains(e.Component) Then Refresh()
+  End Sub
 
   Protected Overrides Function CreatePropertyTab(ByVal tabType As Type) As PropertyTab
     Return If(tabType Is GetType(PropertiesTab), New FilteredTab(Me), MyBase.CreatePropertyTab(tabType))
