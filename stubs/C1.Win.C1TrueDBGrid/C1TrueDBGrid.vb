@@ -293,7 +293,8 @@ Public Class C1TrueDBGrid
             Return moGrid.RowTemplate.Height
         End Get
         Set(value As Integer)
-            moGrid.RowTemplate.Height = value
+            ' Never lower than its font needs: a lower row shows no text in Mono's DataGridView.
+            moGrid.RowTemplate.Height = Math.Max(value, moGrid.Font.Height + 5)
         End Set
     End Property
 
