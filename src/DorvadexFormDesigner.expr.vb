@@ -1,6 +1,5 @@
 Imports System.Collections.Specialized
 Imports System.ComponentModel.Design
-Imports BpControls
 Imports DORVADEX.BasicCommands
 
 Partial Friend Class frmDesignForm

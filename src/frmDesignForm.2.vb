@@ -1,5 +1,4 @@
 Imports System.Data.Common
-Imports BpControls
 Imports BpEngine1
 Imports C1.Win.C1TrueDBGrid
 Imports System.Data.Odbc

@@ -5,7 +5,6 @@ Imports System.Windows.Forms
 
 
 Imports BpEngine1
-Imports BpControls
 
 Partial Friend Class frmDesignForm
     Inherits System.Windows.Forms.Form

@@ -5,7 +5,6 @@ Imports System.ComponentModel
 Imports System.Collections.Specialized
 Imports System.Windows.Forms.Design
 
-Imports BpControls
 Imports BpEngine1
 
 
