@@ -28,9 +28,6 @@ Module Program
             Console.Error.WriteLine("SQL Server stand-in: set DORVADEX_MARIADB to a MySqlConnector connection string")
             Environment.Exit(2)
         End If
-        ' Defaults that suit callers written for SQL Server; the given string comes last and wins:
-        ' CHAR(36) columns stay strings, zero dates don't throw, @name in a batch is a user variable.
-        Dim connectionString = "GuidFormat=None;ConvertZeroDateTime=True;AllowUserVariables=True;" & mariaDb
         Session.Trace = Environment.GetEnvironmentVariable("DORVADEX_SQL_TRACE") = "1"
 
         Dim listener As New TcpListener(IPAddress.Loopback, port)
@@ -42,7 +39,7 @@ Module Program
         Do
             Dim client = listener.AcceptTcpClient()
             spid = If(spid >= 32000, 51, spid + 1)
-            Dim session As New Session(client, connectionString, spid)
+            Dim session As New Session(client, mariaDb, spid)
             Dim thread As New Thread(AddressOf session.Run) With {.IsBackground = True, .Name = "tds-" & spid}
             thread.Start()
         Loop

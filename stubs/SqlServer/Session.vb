@@ -3,30 +3,25 @@
 '
 ' Requests: PRELOGIN (no TLS), LOGIN7 (any login), SQL batch (T-SQL [names] become MariaDB
 ' `names`), RPC (a procedure name becomes CALL `dbo`.`name`(...) with the parameters in the order
-' sent, their names ignored; sp_executesql runs its statement with its named parameters) and
-' ATTENTION. Output parameters are not sent back; transactions (TM requests) are not supported.
+' sent, their names ignored) and ATTENTION. Anything else is answered with an error.
 '
 ' Result columns, by the .NET type MySqlConnector gives them:
-'   TINYINT(1) / BOOLEAN / BIT(1)                  -> BITN
-'   other integers up to INT and SMALLINT UNSIGNED -> INTN 4 (Int32)
-'   BIGINT, INT UNSIGNED, BIGINT UNSIGNED, BIT(n)  -> INTN 8 (Int64)
-'   FLOAT, DOUBLE, DECIMAL                         -> FLTN 8 (Double)
-'   BINARY, VARBINARY, BLOB                        -> VARBINARY(MAX), sent as PLP
-'   everything else (strings, text, dates, times)  -> NVARCHAR(4000) when the column's declared
-'       length is at most 4000 characters, else NVARCHAR(MAX) sent as PLP. Dates are sent as text:
-'       yyyy-MM-dd for DATE, yyyy-MM-dd HH:mm:ss[.fffffff] otherwise.
+'   BOOLEAN (TINYINT(1))   -> BITN
+'   INT                    -> INTN 4
+'   everything else        -> NVARCHAR(4000) when the column's declared length is at most 4000
+'                             characters (VARCHAR), else NVARCHAR(MAX) sent as PLP (TEXT, LONGTEXT)
 Imports System.Data
 Imports System.Globalization
 Imports System.IO
 Imports System.Net.Sockets
 Imports System.Text
+Imports System.Text.RegularExpressions
 Imports MySqlConnector
 
 Friend Class Session
     Public Shared Trace As Boolean
 
     Private Const CmdSelect = &HC1, CmdOther = &HC5, CmdExecute = &HE0
-    Private Shared ReadOnly Ansi As Encoding = CreateAnsi()
 
     Private ReadOnly _client As TcpClient
     Private ReadOnly _connectionString As String
@@ -36,17 +31,13 @@ Friend Class Session
 
     Private Enum Kind
         Int4
-        Int8
         Bit
-        Float
         Text      ' NVARCHAR(4000)
         LongText  ' NVARCHAR(MAX)
-        Binary    ' VARBINARY(MAX)
     End Enum
 
     Private Class Column
         Public Name As String
-        Public TypeName As String
         Public Kind As Kind
     End Class
 
@@ -181,9 +172,8 @@ Friend Class Session
         r.Finish()
     End Sub
 
-    ' RPC: ALL_HEADERS, procedure name (US_VARCHAR, or 0xFFFF and a procedure id), option flags,
-    ' then parameters: name (B_VARCHAR), status flags, TYPE_INFO, value. Only the first RPC of a
-    ' message is run.
+    ' RPC: ALL_HEADERS, procedure name (US_VARCHAR), option flags, then parameters: name (B_VARCHAR),
+    ' status flags, TYPE_INFO, value.
     Private Sub Rpc(message As Byte())
         Dim r As New Reply(_tds)
         Dim procName = ""
@@ -191,38 +181,19 @@ Friend Class Session
             Dim p As New Reader(message)
             p.Pos = p.I32()
             Dim nameLength = p.U16()
-            If nameLength = &HFFFF Then
-                Dim procId = p.U16()
-                procName = If(procId = 10, "sp_executesql", "procedure id " & procId)
-            Else
-                procName = p.Chars(nameLength)
-            End If
+            If nameLength = &HFFFF Then Throw New NotSupportedException("The SQL Server stand-in runs only procedures given by name.")
+            procName = p.Chars(nameLength)
             p.U16() ' option flags
-            Dim names As New List(Of String), values As New List(Of Object)
-            While Not p.AtEnd AndAlso message(p.Pos) <> &H80 AndAlso message(p.Pos) < &HFE
-                names.Add(p.BVarChar())
-                p.U8() ' status flags: output parameters are passed in like the others
-                values.Add(ReadValue(p))
-            End While
-
-            Using cmd As New MySqlCommand() With {.Connection = Db(), .CommandTimeout = 0}
-                If procName.EndsWith("sp_executesql", StringComparison.OrdinalIgnoreCase) Then
-                    ' @stmt, @params (the declarations), then the named values
-                    If values.Count = 0 OrElse Not TypeOf values(0) Is String Then Throw New ArgumentException("sp_executesql needs a statement.")
-                    cmd.CommandText = TranslateSql(CStr(values(0)))
-                    For i = 2 To values.Count - 1
-                        cmd.Parameters.AddWithValue(names(i), values(i))
-                    Next
-                Else
-                    Dim args As New List(Of String)
-                    For i = 0 To values.Count - 1
-                        args.Add("@p" & i)
-                        cmd.Parameters.AddWithValue("@p" & i, values(i))
-                    Next
-                    cmd.CommandText = "CALL " & ProcedureName(procName) & "(" & String.Join(", ", args) & ")"
-                End If
+            Using cmd As New MySqlCommand() With {.Connection = Db()}
+                Dim args As New List(Of String)
+                While Not p.AtEnd
+                    p.BVarChar() ' name
+                    p.U8() ' status flags
+                    args.Add("@p" & args.Count)
+                    cmd.Parameters.AddWithValue(args.Last(), ReadValue(p))
+                End While
+                cmd.CommandText = "CALL " & ProcedureName(procName) & "(" & String.Join(", ", args) & ")"
                 If RunCommand(cmd, r, True, procName) Then
-                    r.ReturnStatus(0)
                     r.Done(Reply.TokenDoneProc, 0, CmdExecute, 0)
                 Else
                     r.Done(Reply.TokenDoneProc, Reply.DoneError, CmdExecute, 0)
@@ -234,48 +205,22 @@ Friend Class Session
         r.Finish()
     End Sub
 
-    ' One RPC parameter value: Nothing is never returned, DBNull.Value stands for NULL.
+    ' One RPC parameter value, DBNull.Value for NULL. Only the types AddWithValue gives DORVADEX's
+    ' values: INTN 4 (Integer), BITN (Boolean) and NVARCHAR (String and DBNull; (MAX) sent as PLP).
     Private Shared Function ReadValue(p As Reader) As Object
         Dim type = p.U8()
         Select Case type
-            Case &H26, &H68, &H6D, &H6E, &H6F, &H24 ' INTN, BITN, FLTN, MONEYN, DATETIMN, GUID
+            Case &H26, &H68 ' INTN, BITN
                 p.U8() ' maximum length
                 Dim n = p.U8()
                 If n = 0 Then Return DBNull.Value
                 Dim b = p.Bytes(n)
-                Select Case type
-                    Case &H26
-                        Select Case n
-                            Case 1 : Return CInt(b(0))
-                            Case 2 : Return CInt(BitConverter.ToInt16(b, 0))
-                            Case 4 : Return BitConverter.ToInt32(b, 0)
-                            Case Else : Return BitConverter.ToInt64(b, 0)
-                        End Select
-                    Case &H68 : Return b(0) <> 0
-                    Case &H6D : Return If(n = 4, CDbl(BitConverter.ToSingle(b, 0)), BitConverter.ToDouble(b, 0))
-                    Case &H6E
-                        If n = 4 Then Return BitConverter.ToInt32(b, 0) / 10000D
-                        Return ((CLng(BitConverter.ToInt32(b, 0)) << 32) Or BitConverter.ToUInt32(b, 4)) / 10000D
-                    Case &H6F
-                        If n = 4 Then Return New DateTime(1900, 1, 1).AddDays(BitConverter.ToUInt16(b, 0)).AddMinutes(BitConverter.ToUInt16(b, 2))
-                        Return New DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(b, 0)) _
-                            .AddTicks(CLng(Math.Round(BitConverter.ToUInt32(b, 4) * 10000000.0 / 300)))
-                    Case Else : Return New Guid(b)
-                End Select
-            Case &H6A, &H6C ' DECIMALN, NUMERICN: sign byte, then the unscaled value little-endian
-                p.U8() : p.U8() ' maximum length, precision
-                Dim scale = p.U8()
-                Dim n = p.U8()
-                If n = 0 Then Return DBNull.Value
-                Dim positive = p.U8() = 1
-                Dim magnitude(15) As Byte
-                Buffer.BlockCopy(p.Bytes(n - 1), 0, magnitude, 0, n - 1)
-                If BitConverter.ToInt32(magnitude, 12) <> 0 Then Throw New OverflowException("A decimal parameter is too large.")
-                Return New Decimal(BitConverter.ToInt32(magnitude, 0), BitConverter.ToInt32(magnitude, 4),
-                                   BitConverter.ToInt32(magnitude, 8), Not positive, CByte(scale))
-            Case &HE7, &HEF, &HA7, &HAF, &HA5, &HAD ' NVARCHAR, NCHAR, VARCHAR, CHAR, VARBINARY, BINARY
+                If type = &H68 Then Return b(0) <> 0
+                If n = 4 Then Return BitConverter.ToInt32(b, 0)
+                Throw New NotSupportedException("The SQL Server stand-in does not support INTN parameters of " & n & " bytes.")
+            Case &HE7 ' NVARCHAR
                 Dim maxLength = p.U16()
-                If type <> &HA5 AndAlso type <> &HAD Then p.Bytes(5) ' collation
+                p.Bytes(5) ' collation
                 Dim data As Byte()
                 If maxLength = &HFFFF Then ' (MAX): PLP
                     data = p.Plp()
@@ -284,14 +229,9 @@ Friend Class Session
                     data = If(n = &HFFFF, Nothing, p.Bytes(n))
                 End If
                 If data Is Nothing Then Return DBNull.Value
-                Select Case type
-                    Case &HE7, &HEF : Return Encoding.Unicode.GetString(data)
-                    Case &HA7, &HAF : Return Ansi.GetString(data)
-                    Case Else : Return data
-                End Select
-            Case Else
-                Throw New NotSupportedException("The SQL Server stand-in does not support parameters of TDS type 0x" & type.ToString("X2") & ".")
+                Return Encoding.Unicode.GetString(data)
         End Select
+        Throw New NotSupportedException("The SQL Server stand-in does not support parameters of TDS type 0x" & type.ToString("X2") & ".")
     End Function
 
     ' Runs a MariaDB command and writes every result set (COLMETADATA, ROWs, DONE with its row
@@ -354,19 +294,12 @@ Friend Class Session
         Dim cols(rd.FieldCount - 1) As Column
         For i = 0 To cols.Length - 1
             Dim t = rd.GetFieldType(i)
-            Dim c As New Column With {.Name = rd.GetName(i), .TypeName = rd.GetDataTypeName(i).ToUpperInvariant()}
+            Dim c As New Column With {.Name = rd.GetName(i)}
             Dim size = If(schema(i).ColumnSize, -1)
-            If t Is GetType(Boolean) OrElse (c.TypeName = "BIT" AndAlso size = 1) Then
+            If t Is GetType(Boolean) Then
                 c.Kind = Kind.Bit
-            ElseIf t Is GetType(SByte) OrElse t Is GetType(Byte) OrElse t Is GetType(Short) OrElse
-                   t Is GetType(UShort) OrElse t Is GetType(Integer) Then
+            ElseIf t Is GetType(Integer) Then
                 c.Kind = Kind.Int4
-            ElseIf t Is GetType(UInteger) OrElse t Is GetType(Long) OrElse t Is GetType(ULong) Then
-                c.Kind = Kind.Int8
-            ElseIf t Is GetType(Single) OrElse t Is GetType(Double) OrElse t Is GetType(Decimal) Then
-                c.Kind = Kind.Float
-            ElseIf t Is GetType(Byte()) Then
-                c.Kind = Kind.Binary
             ElseIf size > 0 AndAlso size <= 4000 Then
                 c.Kind = Kind.Text
             Else
@@ -386,12 +319,9 @@ Friend Class Session
             r.U16(&H1)
             Select Case c.Kind
                 Case Kind.Int4 : r.U8(&H26) : r.U8(4)
-                Case Kind.Int8 : r.U8(&H26) : r.U8(8)
                 Case Kind.Bit : r.U8(&H68) : r.U8(1)
-                Case Kind.Float : r.U8(&H6D) : r.U8(8)
                 Case Kind.Text : r.U8(&HE7) : r.U16(8000) : r.Bytes(Reply.Collation)
                 Case Kind.LongText : r.U8(&HE7) : r.U16(&HFFFF) : r.Bytes(Reply.Collation)
-                Case Kind.Binary : r.U8(&HA5) : r.U16(&HFFFF)
             End Select
             r.BVarChar(If(c.Name.Length > 128, c.Name.Substring(0, 128), c.Name))
         Next
@@ -402,18 +332,9 @@ Friend Class Session
         If value Is Nothing OrElse TypeOf value Is DBNull Then Return Nothing
         Select Case c.Kind
             Case Kind.Int4 : Return Convert.ToInt32(value)
-            Case Kind.Int8 : Return Convert.ToInt64(value)
             Case Kind.Bit : Return Convert.ToBoolean(value)
-            Case Kind.Float : Return Convert.ToDouble(value)
-            Case Kind.Binary : Return CType(value, Byte())
         End Select
-        Dim text As String
-        If TypeOf value Is DateTime Then
-            text = CDate(value).ToString(If(c.TypeName = "DATE", "yyyy-MM-dd", "yyyy-MM-dd HH:mm:ss.FFFFFFF"), CultureInfo.InvariantCulture)
-        Else
-            text = Convert.ToString(value, CultureInfo.InvariantCulture)
-        End If
-        Dim bytes = Encoding.Unicode.GetBytes(text)
+        Dim bytes = Encoding.Unicode.GetBytes(Convert.ToString(value, CultureInfo.InvariantCulture))
         If c.Kind = Kind.Text AndAlso bytes.Length > 8000 Then
             Throw New InvalidDataException("A value of column " & c.Name & " is longer than 4000 characters.")
         End If
@@ -427,12 +348,8 @@ Friend Class Session
             Select Case cols(i).Kind
                 Case Kind.Int4
                     If v Is Nothing Then r.U8(0) Else r.U8(4) : r.I32(CInt(v))
-                Case Kind.Int8
-                    If v Is Nothing Then r.U8(0) Else r.U8(8) : r.I64(CLng(v))
                 Case Kind.Bit
                     If v Is Nothing Then r.U8(0) Else r.U8(1) : r.U8(If(CBool(v), 1, 0))
-                Case Kind.Float
-                    If v Is Nothing Then r.U8(0) Else r.U8(8) : r.F64(CDbl(v))
                 Case Kind.Text
                     If v Is Nothing Then
                         r.U16(&HFFFF)
@@ -445,86 +362,18 @@ Friend Class Session
         Next
     End Sub
 
-    ' T-SQL to MariaDB: [name] becomes `name` ("]]" inside is "]"); 'string literals' and
-    ' "quoted text" are copied as they are.
-    Friend Shared Function TranslateSql(sql As String) As String
-        Dim sb As New StringBuilder(sql.Length)
-        Dim i = 0
-        While i < sql.Length
-            Dim c = sql(i)
-            If c = "'"c OrElse c = """"c Then
-                Dim j = i + 1
-                While j < sql.Length
-                    If sql(j) = c Then
-                        If j + 1 < sql.Length AndAlso sql(j + 1) = c Then j += 2 : Continue While
-                        Exit While
-                    End If
-                    j += 1
-                End While
-                Dim stop_ = Math.Min(j + 1, sql.Length)
-                sb.Append(sql, i, stop_ - i)
-                i = stop_
-            ElseIf c = "["c Then
-                Dim name As New StringBuilder()
-                Dim j = i + 1
-                While j < sql.Length
-                    If sql(j) = "]"c Then
-                        If j + 1 < sql.Length AndAlso sql(j + 1) = "]"c Then
-                            name.Append("]"c)
-                            j += 2
-                            Continue While
-                        End If
-                        Exit While
-                    End If
-                    name.Append(sql(j))
-                    j += 1
-                End While
-                If j >= sql.Length Then Throw New FormatException("Unclosed [ in the SQL text.")
-                sb.Append(Quote(name.ToString()))
-                i = j + 1
-            Else
-                sb.Append(c)
-                i += 1
-            End If
-        End While
-        Return sb.ToString()
+    ' T-SQL to MariaDB: [name] becomes `name`.
+    Private Shared Function TranslateSql(sql As String) As String
+        Return Regex.Replace(sql, "\[([^\]]*)\]", Function(m) Quote(m.Groups(1).Value))
     End Function
 
-    ' "dbo.[uspSystemForm_type]" -> `dbo`.`uspSystemForm_type`: the part before the name is the
-    ' MariaDB database (the schema dbo is a database there); a bare name stays in the current one.
-    Friend Shared Function ProcedureName(name As String) As String
-        Dim parts As New List(Of String)
-        Dim part As New StringBuilder()
-        Dim i = 0
-        While i < name.Length
-            Dim c = name(i)
-            If c = "["c Then
-                Dim j = name.IndexOf("]"c, i + 1)
-                If j < 0 Then j = name.Length
-                part.Append(name, i + 1, j - i - 1)
-                i = j + 1
-            ElseIf c = "."c Then
-                parts.Add(part.ToString())
-                part.Clear()
-                i += 1
-            Else
-                If c <> """"c AndAlso c <> "`"c Then part.Append(c)
-                i += 1
-            End If
-        End While
-        parts.Add(part.ToString().Trim())
-        Dim proc = Quote(parts(parts.Count - 1))
-        If parts.Count > 1 AndAlso parts(parts.Count - 2).Trim() <> "" Then Return Quote(parts(parts.Count - 2).Trim()) & "." & proc
-        Return proc
+    ' "dbo.[uspSystemForm_type]" -> `dbo`.`uspSystemForm_type`: the schema dbo is the MariaDB
+    ' database of that name.
+    Private Shared Function ProcedureName(name As String) As String
+        Return String.Join(".", name.Split("."c).Select(Function(part) Quote(part.Trim().Trim("["c, "]"c))))
     End Function
 
     Private Shared Function Quote(name As String) As String
         Return "`" & name.Replace("`", "``") & "`"
-    End Function
-
-    ' VARCHAR parameters come in the code page of the collation sent at login (1252).
-    Private Shared Function CreateAnsi() As Encoding
-        Encoding.RegisterProvider(CodePagesEncodingProvider.Instance)
-        Return Encoding.GetEncoding(1252)
     End Function
 End Class

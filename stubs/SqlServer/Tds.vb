@@ -146,16 +146,14 @@ Friend Class Reply
     Public Shared ReadOnly Collation As Byte() = {&H9, &H4, &HD0, &H0, &H34}
 
     Private ReadOnly _tds As TdsStream
-    Private ReadOnly _type As Integer
     Private _buf As New MemoryStream()
     Private _packetId As Integer = 1
     Private _doneQueued As Boolean
     Private _doneToken, _doneStatus, _doneCmd As Integer
     Private _doneCount As Long
 
-    Public Sub New(tds As TdsStream, Optional type As Integer = &H4)
+    Public Sub New(tds As TdsStream)
         _tds = tds
-        _type = type
     End Sub
 
     Public Sub U8(value As Integer)
@@ -172,10 +170,6 @@ Friend Class Reply
     End Sub
 
     Public Sub I64(value As Long)
-        Bytes(BitConverter.GetBytes(value))
-    End Sub
-
-    Public Sub F64(value As Double)
         Bytes(BitConverter.GetBytes(value))
     End Sub
 
@@ -278,11 +272,6 @@ Friend Class Reply
         I32(1)  ' line
     End Sub
 
-    Public Sub ReturnStatus(value As Integer)
-        Token(&H79)
-        I32(value)
-    End Sub
-
     ' Sends every full packet now and keeps the rest (at least one byte stays for the last packet).
     Public Sub FlushFull()
         Dim room = _tds.PacketSize - 8
@@ -310,7 +299,7 @@ Friend Class Reply
     Private Sub Send(data As Byte(), offset As Integer, count As Integer, last As Boolean)
         Dim packet(count + 7) As Byte
         Dim length = count + 8
-        packet(0) = CByte(_type)
+        packet(0) = &H4 ' tabular result
         packet(1) = CByte(If(last, 1, 0))
         packet(2) = CByte(length >> 8)
         packet(3) = CByte(length And &HFF)
