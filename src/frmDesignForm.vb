@@ -332,10 +332,7 @@ Partial Class frmDesignForm
           ControlCopy()
         Case "paste" : ControlPaste()
         Case "delete" : ControlRemove()
-        Case "bringtofront" : menuService.GlobalInvoke(StandardCommands.BringToFront)
-        Case "sendtoback" : menuService.GlobalInvoke(StandardCommands.SendToBack)
-        Case "lockcontrols" : menuService.GlobalInvoke(StandardCommands.LockControls)
-        Case "taborder" : menuService.GlobalInvoke(StandardCommands.TabOrder)
+        Case "bringtofront", "sendtoback", "lockcontrols", "taborder" : StandardCommandInvoke(sTag)
       End Select
     Catch ex As Exception
       ShowError(Me, ex.Message)
@@ -386,12 +383,17 @@ Partial Class frmDesignForm
           ShowMessageOk(Me, "Elementi nel layout: ", iCount.ToString)
         Case Else
           ' The other tags are the names of the standard commands for alignment, size and spacing.
-          Dim oCommand As FieldInfo = GetType(StandardCommands).GetField(sTag, BindingFlags.Public Or BindingFlags.Static Or BindingFlags.IgnoreCase)
-          If oCommand IsNot Nothing Then menuService.GlobalInvoke(CType(oCommand.GetValue(Nothing), CommandID))
+          StandardCommandInvoke(sTag)
       End Select
     Catch ex As Exception
       ShowError(Me, ex.Message)
     End Try
+  End Sub
+
+  ''' <summary>Invokes the standard command of that name, in any case.</summary>
+  Private Sub StandardCommandInvoke(ByVal psName As String)
+    Dim oCommand As FieldInfo = GetType(StandardCommands).GetField(psName, BindingFlags.Public Or BindingFlags.Static Or BindingFlags.IgnoreCase)
+    If oCommand IsNot Nothing Then menuService.GlobalInvoke(CType(oCommand.GetValue(Nothing), CommandID))
   End Sub
 
   ''' <summary>
