@@ -9,6 +9,17 @@ Friend Class DorvadexToolStrip
   Public Sub New()
     MyBase.New(New ToolStripItem() {})
   End Sub
+
+  ''' <summary>
+  ''' Mono leaves a hosted text box 1 pixel wide when its text is set after it joined the strip:
+  ''' each hosted control is given its item's bounds.
+  ''' </summary>
+  Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
+    MyBase.OnLayout(e)
+    For Each oHost As ToolStripControlHost In Items.OfType(Of ToolStripControlHost)
+      oHost.Control.Bounds = oHost.Bounds
+    Next
+  End Sub
 End Class
 
 Friend Class DorvadexSplitContainer
