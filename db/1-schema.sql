@@ -66,11 +66,11 @@ BEGIN
    ORDER BY TextLang = pLang DESC LIMIT 1;
 END //
 
--- 1 for a grid layout (root <Layout>), 2 for a form layout (root <LAYOUT>), else 0.
+-- 1 for a grid layout (root <Layout>, with attributes or empty too), 2 for a form layout (root <LAYOUT>), else 0.
 CREATE PROCEDURE uspSystemFormLayout_type(IN pLayoutID INT, IN pFormName VARCHAR(100), IN pDataIndex INT, IN pDbCustom VARCHAR(100))
 BEGIN
   SELECT CASE WHEN LayoutXml LIKE BINARY '%<LAYOUT>%' THEN 2
-              WHEN LayoutXml LIKE BINARY '%<Layout>%' THEN 1 ELSE 0 END
+              WHEN LayoutXml REGEXP BINARY '<Layout[[:space:]/>]' THEN 1 ELSE 0 END
     FROM SystemFormLayouts
    WHERE LayoutID = pLayoutID AND FormName = pFormName AND DataIndex = pDataIndex AND DbCustom = pDbCustom;
 END //

@@ -11,10 +11,17 @@ Friend Class DorvadexToolStrip
   End Sub
 
   ''' <summary>
-  ''' Mono leaves a hosted text box 1 pixel wide when its text is set after it joined the strip:
-  ''' each hosted control is given its item's bounds.
+  ''' Mono sizes a hosted text box by its text, not by the size that the designer file gives it,
+  ''' and leaves it 1 pixel wide when its text is set after it joined the strip: each hosted
+  ''' control keeps the width it has at the first layout and is given its item's bounds.
   ''' </summary>
   Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
+    For Each oHost As ToolStripControlHost In Items.OfType(Of ToolStripControlHost)
+      If oHost.Control.MinimumSize.IsEmpty Then
+        oHost.Control.MinimumSize = New Size(oHost.Width, 0)
+        oHost.Control.MaximumSize = oHost.Control.MinimumSize
+      End If
+    Next
     MyBase.OnLayout(e)
     For Each oHost As ToolStripControlHost In Items.OfType(Of ToolStripControlHost)
       oHost.Control.Bounds = oHost.Bounds

@@ -47,6 +47,8 @@ Public Class GalbeZa
             End If
         End If
         '
+        RemoveHandler BpEngine1.App.MainForm.FormClosing, AddressOf MainFormClosing
+        AddHandler BpEngine1.App.MainForm.FormClosing, AddressOf MainFormClosing
         Select Case peLayoutType
             Case LayoutTypeEnum.GridLayout 'bGrid = True
                 Dim newdialog = New frmDesignGrid
@@ -77,6 +79,19 @@ Public Class GalbeZa
                 BpEngine1.ShowMessageOk(poOwnerForm, ":#1115#:Il formato XML del layout non è riconducibile ad uno dei formati di layout gestiti dall'applicazione.")
         End Select
         '
+    End Sub
+
+    ''' <summary>
+    ''' Windows Forms closes the designers that the main window owns when it closes, and a designer
+    ''' that stays open keeps it open; Mono doesn't, and ends the process disposing them on its
+    ''' finalizer thread.
+    ''' </summary>
+    Private Shared Sub MainFormClosing(sender As Object, e As FormClosingEventArgs)
+        If Type.GetType("Mono.Runtime") Is Nothing Then Return
+        For Each oOwned As Form In CType(sender, Form).OwnedForms.Where(Function(f) f.Visible)
+            oOwned.Close()
+            If Not oOwned.IsDisposed Then e.Cancel = True : Return
+        Next
     End Sub
 
     '--------------------------------------------------------------------------------------

@@ -371,8 +371,7 @@ Partial Friend Class frmDesignForm
                     End Try
                 End While
 
-                mDForm.Width = mNavigator.Width + 15
-                mDForm.Height = mNavigator.Height + 40
+                mDForm.ClientSize = mNavigator.Size
                 If mNavigator IsNot Nothing Then
                     mNavigator.SelectedIndex = 0
                     mNavigator.Visible = True

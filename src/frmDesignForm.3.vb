@@ -175,7 +175,7 @@ Partial Friend Class frmDesignForm
                     ' AutoSize override the values from the XML.
                     If mbIsFormV2 = False Then
                         Select Case psTypeName
-                            Case "wcsnavigator", "kryptonnavigator", "tabcontrol"
+                            Case "wcsnavigator", "navigator", "kryptonnavigator", "tabcontrol"
                                 lo.LayoutAsPanel = mbIsFormEmbedded
                                 lo.backcolor = Color.FromKnownColor(KnownColor.Control)
 

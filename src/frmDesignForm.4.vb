@@ -478,7 +478,7 @@ Partial Friend Class frmDesignForm
                   lsDefault = loTextBox.Text.Trim
                   ' Default designer text such as "DorvadexTextBox1" is not carried over as a
                   ' default value.
-                  If lsDefault.ToLower.EndsWith("textbox") Then lsDefault = ""
+                  If lsDefault.ToLower.TrimEnd("0123456789".ToCharArray).EndsWith("textbox") Then lsDefault = ""
                   lsGuide = lsTypeLabel & " " & _
                             lsStartDelimitator & loTextBox.Left.ToString & ", " & _
                                                  loTextBox.Top.ToString & ", " & _

@@ -56,11 +56,12 @@ Partial Public Class frmDesignGrid
                         ' repainting part-way through.
                         tgDesign.Visible = False
                         tgDesign.LoadLayout(lsFileName)
-                        tgDesign.ResumeLayout()
                         tgDesign.EmptyRows = True
-                        tgDesign.Visible = True
                     Catch ex As Exception
                         ShowError(Me, ex.Message)
+                    Finally
+                        tgDesign.ResumeLayout()
+                        tgDesign.Visible = True
                     End Try
                 End If
             ElseIf lsTag = "filesave" Then
@@ -71,9 +72,10 @@ Partial Public Class frmDesignGrid
                     Try
                         tgDesign.Visible = False
                         tgDesign.SaveLayout(lsFileName)
-                        tgDesign.Visible = True
                     Catch ex As Exception
                         ShowError(Me, ex.Message)
+                    Finally
+                        tgDesign.Visible = True
                     End Try
                 End If
             ElseIf lsTag = "systemformsave" Then

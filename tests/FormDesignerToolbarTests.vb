@@ -112,7 +112,8 @@ Public Class FormDesignerToolbarTests
         Harness.SetProperty(Designed("CheckBox1"), "Location", New Point(10, 40))
         Harness.Click(moDesigner, "optScriptDialogForm")
         Dim sScript As String = Harness.ScriptShown
-        StringAssert.Contains("""Label1 <10, 14, 0, 0>|20 <120, 10, ", sScript)
+        ' The text that the designer gave the text box is no default.
+        StringAssert.IsMatch("""Label1 <10, 14, 0, 0>\|20 <120, 10, \d+, \d+>\|S\|""", sScript)
         StringAssert.Contains("""§ CheckBox1|B <10, 40, ", sScript)
         StringAssert.Contains("If DialogForm(sCaption$, sParams$) Then", sScript)
     End Sub
@@ -175,10 +176,13 @@ Public Class FormDesignerToolbarTests
     <Test>
     Public Sub CloseAsksWhenChangedStaysOnNoAndTellsTheThumbnails()
         Harness.Click(moDesigner, "optTool3")
+        ' Closing the host's main window closes the designer first; on No both stay open.
         Harness.Answer(False)
-        moDesigner.Close()
+        App.MainForm.Close()
         Application.DoEvents()
         Assert.IsTrue(moDesigner.Visible)
+        Assert.IsTrue(App.MainForm.Visible)
+        StringAssert.StartsWith("Il layout corrente non è stato salvato", MessagesShown.Last)
         Harness.Answer(True)
         moDesigner.Close()
         Application.DoEvents()

@@ -28,7 +28,10 @@ Public Class GalbeZaTests
         Harness.WhenModal(Sub(f)
                               oShown = Harness.Find(Of PropertyGrid)(f, "PGrid").SelectedObject
                               oTagShown = oGrid.Columns(0).Tag
-                              oGrid.Columns(0).Tag = "Bianchi"
+                              ' The sheet edits a column's Tag as text, through its property descriptor.
+                              Dim oTag As PropertyDescriptor = TypeDescriptor.GetProperties(oGrid.Columns(0))("Tag")
+                              Assert.IsFalse(oTag.IsReadOnly)
+                              oTag.SetValue(oGrid.Columns(0), oTag.Converter.ConvertFromString("Bianchi"))
                           End Sub)
         GalbeZa.DialogDesignObject(App.MainForm, oGrid)
         Assert.AreSame(oGrid, oShown)

@@ -33,18 +33,23 @@ Public Class GridDesignerTests
     <Test>
     Public Sub EditedColumnsAreSavedToAFileAndLoadBack()
         moDesigner.tgDesign.Columns.Add(New C1.Win.C1TrueDBGrid.C1DataColumn With {.Caption = "Peso", .DataField = "Weight", .Width = 60})
+        Harness.SetProperty(moDesigner.tgDesign, "Caption", "Atleti")
         Dim sFile As String = Path.GetTempFileName
         Harness.Click(moDesigner, "optFileSave", sFile)
         moDesigner.tgDesign.Columns.Clear()
+        Harness.SetProperty(moDesigner.tgDesign, "Caption", "")
         Harness.Click(moDesigner, "optFileOpen", sFile)
         CollectionAssert.AreEqual({"Cognome", "Nome", "Società", "Peso"}, Captions)
         Assert.AreEqual(60, moDesigner.tgDesign.Columns("Weight").Width)
+        Assert.AreEqual("Atleti", moDesigner.tgDesign.Caption)
     End Sub
 
     <Test>
     Public Sub DatabaseSaveAsksAndAsksAgainBeforeOverwritingAndCustomSaveGivesANewLayoutID()
+        Assert.AreEqual(140, Harness.Item(moDesigner, "txtDbCustom").Width, "DbCustom box as wide as designed")
         Harness.Item(moDesigner, "txtFormName").Text = "ATHLETES_LIST_SAVED"
         moDesigner.tgDesign.Columns.RemoveAt(2)
+        Harness.SetProperty(moDesigner.tgDesign, "Caption", "Atleti")
         Harness.Click(moDesigner, "optSystemFormSave", True)
         Assert.AreEqual(1, MessagesShown.Count)
         Harness.Click(moDesigner, "optSystemFormSave", True, False)
@@ -54,9 +59,11 @@ Public Class GridDesignerTests
         Dim iLayoutID As Integer = CInt(Harness.Item(moDesigner, "txtLayoutID").Text)
         Assert.Greater(iLayoutID, 0)
         Harness.CloseAll()
-        GalbeZa.DialogDesign(App.MainForm, GalbeZa.LayoutTypeEnum.GridLayout, iLayoutID, "ATHLETES_LIST_SAVED", 0, "", Nothing)
+        Harness.Answer("ok")
+        GalbeZa.DialogDesign(App.MainForm, GalbeZa.LayoutTypeEnum.Unknown, iLayoutID, "ATHLETES_LIST_SAVED", 0, "", Nothing)
         moDesigner = Harness.Newest(Of frmDesignGrid)()
         CollectionAssert.AreEqual({"Cognome", "Nome"}, Captions)
+        Assert.AreEqual("Atleti", moDesigner.tgDesign.Caption)
     End Sub
 
 End Class

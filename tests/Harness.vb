@@ -7,6 +7,7 @@ Public Class Harness
     <OneTimeSetUp>
     Public Sub HostStart()
         App.MainForm = New Form With {.Width = 1280, .Height = 1024}
+        App.MainForm.Show()
         ' Mono ends the application on an exception in a window's message; a test fails on it instead.
         AddHandler Application.ThreadException, Sub(s, e) moFault = e.Exception
     End Sub

@@ -29,6 +29,20 @@ Public Class RefusalTests
         Assert.AreEqual(0, oDesigner.tgDesign.Columns.Count)
         Harness.Click(oDesigner, "optSystemFormSave", "ok")
         Assert.AreEqual("Manca il nome del modulo a cui il layout è associato.", MessagesShown.Last)
+
+        ' A file that isn't a layout is reported, and the grid shows again.
+        Dim sFile As String = Path.GetTempFileName
+        File.WriteAllText(sFile, "no layout")
+        Harness.Click(oDesigner, "optFileOpen", sFile, "ok")
+        Assert.AreNotEqual("File layout XML", MessagesShown.Last)
+        Assert.IsTrue(oDesigner.tgDesign.Visible)
+
+        ' Saved with no columns, the layout is still known as a grid layout.
+        Harness.Item(oDesigner, "txtFormName").Text = "EMPTY_GRID"
+        Harness.Click(oDesigner, "optSystemFormSave", True)
+        Harness.Answer("ok")
+        GalbeZa.DialogDesign(App.MainForm, GalbeZa.LayoutTypeEnum.Unknown, 0, "EMPTY_GRID", 0, "", Nothing)
+        Assert.AreNotSame(oDesigner, Harness.Newest(Of frmDesignGrid)())
     End Sub
 
     <Test>

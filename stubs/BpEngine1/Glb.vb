@@ -102,7 +102,9 @@ Public Module Glb
         Return Regex.Replace(String.Concat(poParts), "^:#\d+#:", "")
     End Function
 
+    ''' <summary>Shows a message, each "|" of its text as a line break.</summary>
     Private Function MessageBoxShow(ByVal poOwner As Object, ByVal psText As String, ByVal peButtons As MessageBoxButtons, ByVal peIcon As MessageBoxIcon) As Boolean
+        psText = psText.Replace("|", vbNewLine)
         MessagesShown.Add(psText)
         If Answers.Count Then
             Dim oAnswer As Object = Answers.Dequeue

@@ -86,6 +86,8 @@ Public Class C1DataColumn
     End Property
 
     Public Property DefaultValue As String = ""
+    ''' <summary>Edited as text in a property sheet, as a control's Tag is.</summary>
+    <TypeConverter(GetType(StringConverter))>
     Public Property Tag As Object
 
     ''' <summary>The filter cell of this column offers the column's values to pick from.</summary>
@@ -232,7 +234,7 @@ Public Class C1TrueDBGrid
     Public Event FetchCellTips As EventHandler(Of FetchCellTipsEventArgs)
     Public Event FilterButtonClick As EventHandler(Of ColEventArgs)
 
-    Private WithEvents moGrid As New DataGridView With {.Dock = DockStyle.Fill, .AutoGenerateColumns = False, .AllowUserToAddRows = False,
+    Private WithEvents moGrid As New RowsGrid With {.Dock = DockStyle.Fill, .AutoGenerateColumns = False, .AllowUserToAddRows = False,
                                                        .SelectionMode = DataGridViewSelectionMode.FullRowSelect, .ShowCellToolTips = True}
     Private ReadOnly moFilterBar As New Panel With {.Dock = DockStyle.Top, .Height = 22, .Visible = False}
     Private ReadOnly moCaption As New Label With {.Dock = DockStyle.Top, .Visible = False, .TextAlign = ContentAlignment.MiddleCenter}
@@ -471,10 +473,20 @@ Public Class C1TrueDBGrid
 #End Region
 
 #Region " layout files "
-    ''' <summary>Writes the columns (caption, data field, width, visibility) as XML.</summary>
+    ''' <summary>The grid's own properties that a layout carries: those declared here that a property sheet edits as text.</summary>
+    Private Function LayoutProperties() As IEnumerable(Of PropertyDescriptor)
+        Dim lDeclared = GetType(C1TrueDBGrid).GetProperties(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.DeclaredOnly).Select(Function(p) p.Name)
+        Return From oProperty As PropertyDescriptor In TypeDescriptor.GetProperties(Me)
+               Where lDeclared.Contains(oProperty.Name) AndAlso oProperty.IsBrowsable AndAlso Not oProperty.IsReadOnly AndAlso oProperty.Converter.CanConvertFrom(GetType(String))
+    End Function
+
+    ''' <summary>Writes the grid's own properties and its columns (caption, data field, width, visibility) as XML.</summary>
     Public Sub SaveLayout(ByVal poStream As Stream)
         Using oWriter As XmlWriter = XmlWriter.Create(poStream, New XmlWriterSettings With {.Indent = True, .CloseOutput = False})
             oWriter.WriteStartElement("Layout")
+            For Each oProperty As PropertyDescriptor In LayoutProperties()
+                oWriter.WriteAttributeString(oProperty.Name, oProperty.Converter.ConvertToInvariantString(oProperty.GetValue(Me)))
+            Next
             For Each oColumn As C1DataColumn In Columns
                 oWriter.WriteStartElement("Column")
                 oWriter.WriteAttributeString("Caption", oColumn.Caption)
@@ -493,10 +505,15 @@ Public Class C1TrueDBGrid
         End Using
     End Sub
 
-    ''' <summary>Replaces the columns with those of a layout that SaveLayout wrote.</summary>
+    ''' <summary>Reads the properties and replaces the columns with those of a layout that SaveLayout wrote.</summary>
     Public Sub LoadLayout(ByVal poStream As Stream)
         Dim oDocument As New XmlDocument
         oDocument.Load(poStream)
+        For Each oProperty As PropertyDescriptor In LayoutProperties()
+            If oDocument.DocumentElement.HasAttribute(oProperty.Name) Then
+                oProperty.SetValue(Me, oProperty.Converter.ConvertFromInvariantString(oDocument.DocumentElement.GetAttribute(oProperty.Name)))
+            End If
+        Next
         Columns.Clear()
         For Each oNode As XmlElement In oDocument.SelectNodes("/Layout/Column")
             Columns.Add(New C1DataColumn With {.Caption = oNode.GetAttribute("Caption"), .DataField = oNode.GetAttribute("DataField"),
@@ -510,6 +527,21 @@ Public Class C1TrueDBGrid
         End Using
     End Sub
 #End Region
+
+    ''' <summary>The grid's rows: a Ctrl+click adds its row to the selection or takes it out, which Mono's DataGridView doesn't.</summary>
+    Private Class RowsGrid
+        Inherits DataGridView
+
+        Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+            Dim lSelected As List(Of DataGridViewRow) = SelectedRows.Cast(Of DataGridViewRow).ToList
+            Dim iRow As Integer = HitTest(e.X, e.Y).RowIndex
+            MyBase.OnMouseDown(e)
+            If ModifierKeys <> Keys.Control OrElse iRow < 0 Then Return
+            If Not lSelected.Remove(Rows(iRow)) Then lSelected.Add(Rows(iRow))
+            ClearSelection()
+            lSelected.ForEach(Sub(oRow) oRow.Selected = True)
+        End Sub
+    End Class
 
     Public Sub BeginInit() Implements ISupportInitialize.BeginInit
     End Sub
