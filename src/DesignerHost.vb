@@ -75,7 +75,7 @@ Friend Class DesignerHost
     If oDesigner Is Nothing AndAlso (TypeOf component Is GroupBox OrElse TypeOf component Is Panel OrElse TypeOf component Is TabPage) Then
       oDesigner = New ParentControlDesigner
     ElseIf oDesigner Is Nothing AndAlso TypeOf component Is Control Then
-      oDesigner = New ControlDesigner
+      oDesigner = New PlainDesigner
     End If
     If oDesigner IsNot Nothing Then
       ' The control keeps its text: Mono's designers put the name in it.
@@ -552,9 +552,26 @@ Friend Class MenuCommandService
   End Sub
 End Class
 
+''' <summary>A plain control's designer. Mono's drag loop hands the dragged control the drag's own mouse moves,
+''' and its ControlDesigner would begin a second drag inside the first: one drag at a time.</summary>
+Friend Class PlainDesigner
+  Inherits ControlDesigner
+  Private mbDragging As Boolean
+
+  Protected Overrides Sub OnMouseDragBegin(ByVal x As Integer, ByVal y As Integer)
+    If mbDragging Then Return
+    mbDragging = True
+    Try
+      MyBase.OnMouseDragBegin(x, y)
+    Finally
+      mbDragging = False
+    End Try
+  End Sub
+End Class
+
 ''' <summary>The navigator's designer: a click on a tab header goes to the navigator, which shows that page.</summary>
 Friend Class NavigatorDesigner
-  Inherits ControlDesigner
+  Inherits PlainDesigner
 
   ''' <summary>Mono's designers pass the mouse message's point, in the navigator's client coordinates.</summary>
   Protected Overrides Function GetHitTest(ByVal point As Point) As Boolean

@@ -30,12 +30,19 @@ Public Class RefusalTests
         Harness.Click(oDesigner, "optSystemFormSave", "ok")
         Assert.AreEqual("Manca il nome del modulo a cui il layout è associato.", MessagesShown.Last)
 
-        ' A file that isn't a layout is reported, and the grid shows again.
+        ' A file that isn't a grid layout (plain text, a form layout) is reported, and the grid shows again unchanged.
+        oDesigner.tgDesign.Caption = "Grid"
+        oDesigner.tgDesign.Columns.Add(New C1.Win.C1TrueDBGrid.C1DataColumn With {.Caption = "Name"})
         Dim sFile As String = Path.GetTempFileName
-        File.WriteAllText(sFile, "no layout")
-        Harness.Click(oDesigner, "optFileOpen", sFile, "ok")
-        Assert.AreNotEqual("File layout XML", MessagesShown.Last)
-        Assert.IsTrue(oDesigner.tgDesign.Visible)
+        For Each sText As String In {"no layout", "<LAYOUT Caption=""Form""><Column Caption=""Other"" /></LAYOUT>"}
+            File.WriteAllText(sFile, sText)
+            Harness.Click(oDesigner, "optFileOpen", sFile, "ok")
+            Assert.AreNotEqual("File layout XML", MessagesShown.Last)
+            Assert.IsTrue(oDesigner.tgDesign.Visible)
+            Assert.AreEqual("Grid", oDesigner.tgDesign.Caption)
+            Assert.AreEqual(1, oDesigner.tgDesign.Columns.Count)
+        Next
+        oDesigner.tgDesign.Columns.Clear()
 
         ' Saved with no columns, the layout is still known as a grid layout.
         Harness.Item(oDesigner, "txtFormName").Text = "EMPTY_GRID"

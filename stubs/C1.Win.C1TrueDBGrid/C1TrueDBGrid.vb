@@ -509,6 +509,7 @@ Public Class C1TrueDBGrid
     Public Sub LoadLayout(ByVal poStream As Stream)
         Dim oDocument As New XmlDocument
         oDocument.Load(poStream)
+        If oDocument.DocumentElement.Name <> "Layout" Then Throw New XmlException("The file is not a grid layout.")
         For Each oProperty As PropertyDescriptor In LayoutProperties()
             If oDocument.DocumentElement.HasAttribute(oProperty.Name) Then
                 oProperty.SetValue(Me, oProperty.Converter.ConvertFromInvariantString(oDocument.DocumentElement.GetAttribute(oProperty.Name)))
