@@ -131,36 +131,36 @@ Public Class GalbeZa
             '
             stW = New IO.FileStream(sLayoutFileName, IO.FileMode.Create, IO.FileAccess.Write)
             xmlW = New Xml.XmlTextWriter(stW, System.Text.Encoding.UTF8)
-            '
-            ControlsPropertiesRW()
-            miControlID = 0
-            meFormType = peFormType
-            ' May be Nothing. ControlLayoutWrite reads it only for cvFunc_MODIFICA_DATI, so
-            ' callers using that form type must pass it.
-            mdEditInfo = pdEditInfo
-            '
-            With xmlW
-                .Formatting = Xml.Formatting.Indented
-                .WriteStartDocument(True)
-                .WriteStartElement("LAYOUT")
+            Try
+                ControlsPropertiesRW()
+                miControlID = 0
+                meFormType = peFormType
+                ' May be Nothing. ControlLayoutWrite reads it only for cvFunc_MODIFICA_DATI, so
+                ' callers using that form type must pass it.
+                mdEditInfo = pdEditInfo
                 '
-                ControlLayoutWrite(poKNavigatorForSize, xmlW, False)
-                '
-                For Each oTab In poKNavigatorForSize.TabPages
-                    ' Each tab is selected before it is written, so the last tab stays selected
-                    ' afterwards.
-                    poKNavigatorForSize.SelectedTab = oTab
-                    ControlLayoutWrite(oTab, xmlW, True)
-                Next
-                .WriteEndElement()
-                .WriteEndDocument()
-                ' Closing the XmlTextWriter also closes the underlying stream.
-                .Close()
-            End With
-            '
-            stW.Close()
-            stW.Dispose()
-            '
+                With xmlW
+                    .Formatting = Xml.Formatting.Indented
+                    .WriteStartDocument(True)
+                    .WriteStartElement("LAYOUT")
+                    '
+                    ControlLayoutWrite(poKNavigatorForSize, xmlW, False)
+                    '
+                    For Each oTab In poKNavigatorForSize.TabPages
+                        ' Each tab is selected before it is written, so the last tab stays selected
+                        ' afterwards.
+                        poKNavigatorForSize.SelectedTab = oTab
+                        ControlLayoutWrite(oTab, xmlW, True)
+                    Next
+                    .WriteEndElement()
+                    .WriteEndDocument()
+                    ' Closing the XmlTextWriter also closes the underlying stream.
+                    .Close()
+                End With
+            Finally
+                stW.Close()
+                stW.Dispose()
+            End Try
         End If
         '
         Return bOk
@@ -310,21 +310,22 @@ Public Class GalbeZa
         '
         mdPropertiesRW = New Specialized.StringDictionary
         '
-        If BpEngine1.DbReaderOpen(rsData, BpEngine1.AppDatabaseEnum.cvMest, "dbo.[uspSystemFormSaveXML]", False) Then
-            While rsData.Read
-                Dim sFieldName As String = BpEngine1.CvStr(rsData("ItemType").ToString)
-                Dim sFormProperties As String = BpEngine1.CvStr(rsData("ItemProperties").ToString)
-                ' Spaces are removed and the list is wrapped in commas, so "Text, Width" becomes
-                ' ",Text,Width,". StringDictionary keys ignore case, and a repeated ItemType makes
-                ' Add throw.
-                sFormProperties = Replace(sFormProperties, " ", "")
-                sFormProperties = "," & sFormProperties & ","
-                mdPropertiesRW.Add(sFieldName, sFormProperties)
-            End While
-        End If
-        '
-        BpEngine1.DbReaderClose(rsData)
-        '
+        Try
+            If BpEngine1.DbReaderOpen(rsData, BpEngine1.AppDatabaseEnum.cvMest, "dbo.[uspSystemFormSaveXML]", False) Then
+                While rsData.Read
+                    Dim sFieldName As String = BpEngine1.CvStr(rsData("ItemType").ToString)
+                    Dim sFormProperties As String = BpEngine1.CvStr(rsData("ItemProperties").ToString)
+                    ' Spaces are removed and the list is wrapped in commas, so "Text, Width" becomes
+                    ' ",Text,Width,". StringDictionary keys ignore case, and a repeated ItemType makes
+                    ' Add throw.
+                    sFormProperties = Replace(sFormProperties, " ", "")
+                    sFormProperties = "," & sFormProperties & ","
+                    mdPropertiesRW.Add(sFieldName, sFormProperties)
+                End While
+            End If
+        Finally
+            BpEngine1.DbReaderClose(rsData)
+        End Try
     End Sub
 
 End Class

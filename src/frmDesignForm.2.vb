@@ -118,19 +118,21 @@ Partial Friend Class frmDesignForm
         Dim cmdRd As SqlDataReader = Nothing
 
         mdPropertiesRW = New Specialized.StringDictionary
-        If DbReaderOpen(cmdRd, AppDatabaseEnum.Main, "dbo.[uspSystemFormSaveXML]", False) Then
-            Do While cmdRd.Read
-                With cmdRd
-                    Dim key As String = CvStr(!ItemType.ToString(), False)
-                    Dim value As String = CvStr(!ItemProperties.ToString(), False)
-                    value = Replace(value, " ", "")
-                    value = "," & value & ","
-                    mdPropertiesRW.Add(key, value)
-                End With
-            Loop
-        End If
-
-        DbReaderClose(cmdRd)
+        Try
+            If DbReaderOpen(cmdRd, AppDatabaseEnum.Main, "dbo.[uspSystemFormSaveXML]", False) Then
+                Do While cmdRd.Read
+                    With cmdRd
+                        Dim key As String = CvStr(!ItemType.ToString(), False)
+                        Dim value As String = CvStr(!ItemProperties.ToString(), False)
+                        value = Replace(value, " ", "")
+                        value = "," & value & ","
+                        mdPropertiesRW.Add(key, value)
+                    End With
+                Loop
+            End If
+        Finally
+            DbReaderClose(cmdRd)
+        End Try
     End Sub
     ''' <summary>
     ''' Keeps one default-constructed instance of each supported control, keyed by its lower-case

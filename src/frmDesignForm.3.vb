@@ -10,8 +10,8 @@ Partial Friend Class frmDesignForm
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Builds one control from the attributes of the reader's current element and returns it. lo
-    ''' stays Nothing for any type name not listed below.
+    ''' Builds one control from the attributes of the reader's current element and returns it. For
+    ''' any type name not listed below nothing is built and Nothing is returned.
     ''' </summary>
     Private Function ControlXmlRead(psTypeName As String,
                                     ByRef poParent As Object,
@@ -105,6 +105,7 @@ Partial Friend Class frmDesignForm
             Case "picturebox" : lo = mDesigner.CreateComponent(GetType(System.Windows.Forms.PictureBox), lsTemp)
             Case "wcsmonthcalendar", "dorvadexmonthcalendar" : lo = mDesigner.CreateComponent(GetType(DORVADEX.DorvadexMonthCalendar), lsTemp)
         End Select
+        If lo Is Nothing Then Return Nothing
 
         Dim lsNameXml = lsTemp
         ' Children of the navigator get their parent through TabPages.Add above.

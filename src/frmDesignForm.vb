@@ -208,6 +208,8 @@ Partial Class frmDesignForm
       ' The property filter applies only to a single selection whose type name has an entry.
       ' Several selected objects go to the grid unfiltered.
       If selService.SelectionCount = 1 Then
+        Me.propertyGrid1.BrowsableProperties = Nothing
+        Me.propertyGrid1.HiddenProperties = Nothing
         Dim sName As String = objects(0).GetType.Name
         If mdPropertiesRW IsNot Nothing AndAlso mdPropertiesRW.ContainsKey(sName) Then
           ' Spaces are removed and one leading and one trailing comma are stripped, so " ,Text,

@@ -68,7 +68,7 @@ Public Class frmDesignFormMeta
                 ' and later picked fields open a new column 240 pixels further right, back at the
                 ' starting top.
                 bElementoLeft += 240
-                bElementoHei = lngTopStart
+                bElementoHei = Math.Max(lngTopStart, 4)
             End If
             Try
                 ' Moving the bookmark makes that selected row current, so the column Text reads

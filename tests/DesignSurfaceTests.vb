@@ -70,6 +70,10 @@ Public Class DesignSurfaceTests
         Harness.Raise(moDesigner.cmbSelected, "OnDropDownClosed")
         Assert.AreSame(Designed("Photo"), Harness.Selection(oWeight).PrimarySelection)
         Assert.IsTrue(moDesigner.cmdImageGet.Enabled)
+
+        ' A type without a list of its own (the designed form) shows all its properties.
+        Harness.SelectOnly(oWeight.FindForm)
+        CollectionAssert.IsSubsetOf({"BackColor", "Name", "Text"}, Harness.GridShown(moDesigner.propertyGrid1))
     End Sub
 
     <Test>

@@ -42,6 +42,10 @@ Public Class RefusalTests
             Assert.AreEqual("Grid", oDesigner.tgDesign.Caption)
             Assert.AreEqual(1, oDesigner.tgDesign.Columns.Count)
         Next
+        ' A file that can't be written is reported, and the grid shows again.
+        Harness.Click(oDesigner, "optFileSave", Path.Combine(sFile, "grid.xml"), "ok")
+        Assert.AreNotEqual("File layout XML", MessagesShown.Last)
+        Assert.IsTrue(oDesigner.tgDesign.Visible)
         oDesigner.tgDesign.Columns.Clear()
 
         ' Saved with no columns, the layout is still known as a grid layout.
@@ -53,7 +57,7 @@ Public Class RefusalTests
     End Sub
 
     <Test>
-    Public Sub AnElementOfAnUnknownTypeIsReportedAndTheRestStillLoads()
+    Public Sub AnElementOfAnUnknownTypeIsSkippedAndTheRestStillLoads()
         Dim oDesigner As frmDesignForm = Harness.FormDesigner("ATHLETES")
         Dim oXml As XmlDocument = Harness.SavedXml(oDesigner)
         Dim oWeight As XmlElement = CType(oXml.SelectSingleNode("//*[@Name='Weight']"), XmlElement)
@@ -61,7 +65,7 @@ Public Class RefusalTests
         Dim sFile As String = Path.GetTempFileName
         oXml.Save(sFile)
         Harness.Click(oDesigner, "optFileOpen", sFile, "ok")
-        Assert.AreEqual(1, MessagesShown.Where(Function(m) m <> "File layout XML").Count, String.Join("|", MessagesShown))
+        Assert.IsEmpty(MessagesShown.Where(Function(m) m <> "File layout XML"), String.Join("|", MessagesShown))
         Assert.IsEmpty(oDesigner.Controls.Find("Weight", True))
         Assert.IsNotEmpty(oDesigner.Controls.Find("L_Weight", True))
         Assert.IsNotEmpty(oDesigner.Controls.Find("Photo", True))
