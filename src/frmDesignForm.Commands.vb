@@ -341,7 +341,7 @@ Partial Friend Class frmDesignForm
             lsControlName = loControl.Name
             mDesigner.DestroyComponent(loControl)
             If Not mdControls.ContainsKey(lsControlName) Then
-               mDesigner.GetDesigner(CType(loControlCopy, System.ComponentModel.IComponent)).Component.Site.Name = lsControlName
+               CType(loControlCopy, IComponent).Site.Name = lsControlName
             End If
          End If
 
@@ -415,11 +415,11 @@ Partial Friend Class frmDesignForm
                                        "che ne identifichi la relazione " & _
                                        "(ad esempio: Label1-Text1, L_Item21 - Item21)")
                   End If
-                  loHash.Add(lsOrd, CObj(loTextBox))
+                  loHash.Add(lsOrd, loTextBox)
                ElseIf TypeOf loControl Is CheckBox Then
                   loCheckbox = CType(loControl, CheckBox)
                   lsOrd = "E" & Format(loCheckbox.Top, "000000") & Format(loCheckbox.Left, "000000")
-                  loHash.Add(lsOrd, CObj(loCheckbox))
+                  loHash.Add(lsOrd, loCheckbox)
                ElseIf TypeOf loControl Is Label Then
                   lsCh = Regex.Replace(loControl.Name, "\D", "")
                   If IsNumeric(lsCh) = False Then
@@ -446,7 +446,7 @@ Partial Friend Class frmDesignForm
                   If Len(lsCh) Then
                      For Each lsTrack In loTab1.Controls
                         'cerco la label
-                        If TypeOf lsTrack Is Label AndAlso CType(lsTrack, Label).Name.ToString.EndsWith(lsCh) Then
+                        If TypeOf lsTrack Is Label AndAlso CType(lsTrack, Label).Name.EndsWith(lsCh) Then
                            loLabel = CType(lsTrack, Label)
                            Exit For
                         End If

@@ -88,8 +88,7 @@ Partial Friend Class frmDesignForm
 
             Case "tabpage", "page"
                 lo = mDesigner.CreateComponent(GetType(TabPage), lsTemp)
-                ' This cast requires mNavigator to derive from TabControl.
-                CType(mNavigator, System.Windows.Forms.TabControl).TabPages.Add(lo)
+                mNavigator.TabPages.Add(lo)
 
 
             Case "wcsheader", "kryptonheader", "dorvadexheader" : lo = mDesigner.CreateComponent(GetType(DORVADEX.DorvadexHeader), lsTemp)
@@ -166,7 +165,6 @@ Partial Friend Class frmDesignForm
                                     ' and is reported below.
                                     mdControlsAnchored.Add(lo, loValue)
                                 Else
-                                    loValue = loTypeConverter.ConvertFromInvariantString(lsValue)
                                     loPropInfo.SetValue(lo, loValue, Nothing)
                                 End If
                             End If

@@ -202,7 +202,7 @@ Partial Friend Class frmDesignForm
     End Function
 #End Region
 
-    Private Function NavigatorNew() As Object
+    Private Function NavigatorNew() As Boolean
         Dim bRet As Boolean = True
 
         ' If MsgSave returns False the current layout is left untouched.
@@ -214,10 +214,8 @@ Partial Friend Class frmDesignForm
                 mDesigner.DestroyComponent(mNavigator)
                 mNavigator = Nothing
             End If
-            mNavigator = New DorvadexNavigator
             mNavigator = CType(mDesigner.CreateComponent(GetType(DorvadexNavigator), "tabBack"), DorvadexNavigator)
-            Dim oTab As TabPage = New TabPage
-            oTab = CType(mDesigner.CreateComponent(GetType(TabPage)), TabPage)
+            Dim oTab As TabPage = CType(mDesigner.CreateComponent(GetType(TabPage)), TabPage)
             ' The page caption is the name the designer host gave the new page.
             oTab.Text = oTab.Name
             With mNavigator
@@ -279,7 +277,6 @@ Partial Friend Class frmDesignForm
                     mDesigner.DestroyComponent(mNavigator)
                     mNavigator = Nothing
                 End If
-                mNavigator = New DorvadexNavigator
                 mNavigator = CType(mDesigner.CreateComponent(GetType(DorvadexNavigator), "tabBack"), DorvadexNavigator)
 
             Catch exc As Exception

@@ -132,7 +132,7 @@ Partial Class frmDesignForm
     panView.Controls.Add(view)
 
     ' The selection handler is attached only when the container supplies a selection service.
-    Dim selService As SelectionService = CType(DirectCast(serviceContainer.GetService(GetType(ISelectionService)), ISelectionService), SelectionService)
+    Dim selService As ISelectionService = DirectCast(serviceContainer.GetService(GetType(ISelectionService)), ISelectionService)
 
     ' Hook up our own in class handlers for "events"
     If Not selService Is Nothing Then
