@@ -40,9 +40,9 @@ Public Class GalbeZa
             ' the message below is shown.
             iLayoutType = CInt(BpEngine1.DbRead(poOwnerForm, "dbo.[uspSystemFormLayout_type]", BpEngine1.AppConvertAsEnum.cvInteger, _
                                     piLayoutID, psFormName, piDataIndex, psDbCustom))
-            If iLayoutType = 1 Then
+            If iLayoutType = LayoutTypeEnum.GridLayout Then
                 peLayoutType = LayoutTypeEnum.GridLayout
-            ElseIf iLayoutType = 2 Then
+            ElseIf iLayoutType = LayoutTypeEnum.FormLayout Then
                 peLayoutType = LayoutTypeEnum.FormLayout
             End If
         End If
