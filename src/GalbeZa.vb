@@ -181,7 +181,7 @@ Public Class GalbeZa
         Dim sValue As String
         Dim sPropName As String
         Dim sLayProp As String
-        Dim sSerchKey As String
+        Dim sSearchKey As String
         Dim sTypeName As String
         Dim sItemName As String
         Dim bIsRW As Boolean
@@ -192,18 +192,18 @@ Public Class GalbeZa
         '
         miControlID = miControlID + 1
         If TypeOf poControl Is DorvadexNavigator Then
-            sSerchKey = "TC--"  'TabControl
+            sSearchKey = "TC--"  'TabControl
         ElseIf TypeOf poControl Is TabPage Then
-            sSerchKey = "TP--"  'TabPage
+            sSearchKey = "TP--"  'TabPage
         ElseIf TypeOf poControl Is GroupBox Then
-            sSerchKey = "GB--"  'GroupBox
+            sSearchKey = "GB--"  'GroupBox
         Else
-            sSerchKey = "EL--"  'Controllo generico
+            sSearchKey = "EL--"  'Controllo generico
         End If
         ' The counter is shared across the whole tree, so names are unique per file and follow
         ' depth-first order. The fifth control written, if a TabPage, is "TP--0005".
-        sSerchKey = sSerchKey & Format(miControlID, "0000")
-        poWriter.WriteStartElement(sSerchKey)
+        sSearchKey = sSearchKey & Format(miControlID, "0000")
+        poWriter.WriteStartElement(sSearchKey)
         '
         sTypeName = poControl.GetType.Name
         Select Case sTypeName.ToLower
@@ -245,17 +245,17 @@ Public Class GalbeZa
                         End If
                         poWriter.WriteAttributeString("CheckValue", sLayProp)
                     Else
-                        sSerchKey = ""
+                        sSearchKey = ""
                         bIsRW = True
                         ' If a type is not in the list, or its list is empty, every readable
                         ' property is written.
                         If mdPropertiesRW.ContainsKey(sTypeName) Then
-                            sSerchKey = mdPropertiesRW.Item(sTypeName)
-                            If Len(sSerchKey) Then
+                            sSearchKey = mdPropertiesRW.Item(sTypeName)
+                            If Len(sSearchKey) Then
                                 ' The surrounding commas make the match exact, ignoring case, so
                                 ' "Text" does not match ",TextAlign,".
                                 sLayProp = "," & sPropName & ","
-                                bIsRW = (InStr(sSerchKey, sLayProp, CompareMethod.Text) > 0)
+                                bIsRW = (InStr(sSearchKey, sLayProp, CompareMethod.Text) > 0)
                             End If
                         End If
                         '
@@ -293,8 +293,8 @@ Public Class GalbeZa
         poWriter.WriteEndElement()
         '
         If pbWriteChildren AndAlso poControl.Controls.Count Then
-            sSerchKey = "OnContainer"
-            poWriter.WriteStartElement(sSerchKey)
+            sSearchKey = "OnContainer"
+            poWriter.WriteStartElement(sSearchKey)
             For Each oControlChild In poControl.Controls
                 ControlLayoutWrite(oControlChild, poWriter, pbWriteChildren)
             Next

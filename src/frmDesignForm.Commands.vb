@@ -253,11 +253,11 @@ Partial Friend Class frmDesignForm
    End Sub
 
    Private Sub ControlPaste()
-      Dim lnCount% = CType(App.ObjectCopyPaste, Object()).GetUpperBound(0)
+      Dim lnLast% = CType(App.ObjectCopyPaste, Object()).GetUpperBound(0)
 
       ' An empty clipboard array has upper bound -1. In that case the pending cut is cancelled and
       ' nothing is pasted.
-      If lnCount = -1 Then
+      If lnLast = -1 Then
          mbCopyPasteIsCut = False
          Return
       End If
@@ -279,7 +279,7 @@ Partial Friend Class frmDesignForm
       Dim lxPropertyToSet As Reflection.PropertyInfo
       Dim loColl As New Collection
 
-      For i% = 0 To lnCount
+      For i% = 0 To lnLast
          loControl = CType(App.ObjectCopyPaste, Object())(i)
          If loControl Is Nothing Then Continue For
          'Elaboro Control
@@ -376,7 +376,7 @@ Partial Friend Class frmDesignForm
             Dim lnNum% = 0
             Dim lsOrd$ = ""
             Dim lsCh$ = ""
-            Dim lsKey$ = ""
+            Dim lsScript$ = ""
             Dim lsQT$ = """"
             Dim lsData$ = ""
             Dim lsIntesta$ = ""
@@ -394,7 +394,7 @@ Partial Friend Class frmDesignForm
             Dim loHash As New SortedList(Of String, Object)
             Dim lsStartDelimitator$ = "<"
             Dim lsEndDelimitator$ = ">"
-            Dim lsTrack As Object = Nothing
+            Dim loTrack As Object = Nothing
 
             'loop in all'elenco controlli presenti in Tab1
             For Each loControl In loTab1.Controls
@@ -444,10 +444,10 @@ Partial Friend Class frmDesignForm
                   lsCh = Regex.Replace(lsControlName, "\D", "")
                   loLabel = Nothing
                   If Len(lsCh) Then
-                     For Each lsTrack In loTab1.Controls
+                     For Each loTrack In loTab1.Controls
                         'cerco la label
-                        If TypeOf lsTrack Is Label AndAlso CType(lsTrack, Label).Name.EndsWith(lsCh) Then
-                           loLabel = CType(lsTrack, Label)
+                        If TypeOf loTrack Is Label AndAlso CType(loTrack, Label).Name.EndsWith(lsCh) Then
+                           loLabel = CType(loTrack, Label)
                            Exit For
                         End If
                      Next
@@ -526,7 +526,7 @@ Partial Friend Class frmDesignForm
             lsIntesta = "intestazione § help " & lsStartDelimitator & _
                      mDForm.Width.ToString & ", " & _
                      mDForm.Height.ToString & lsEndDelimitator
-            lsKey = _
+            lsScript = _
                "<script>" & _
                "Dim sCaption$ = " & lsQT & lsIntesta & lsQT & vbCrLf & _
                "Dim sParams$ = " & vbTab & lsData & vbCrLf & vbCrLf & _
@@ -535,15 +535,15 @@ Partial Friend Class frmDesignForm
                "' Formato: # numero (##0.00), D data,  B CheckBox, * password, R read-only, nn = testo di nn caratteri"
             ' Only the declarations and help lines are passed to TrimAllByRef; the DialogForm call
             ' block is appended afterwards.
-            TrimAllByRef(lsKey)
-            lsKey = lsKey & vbCrLf & vbCrLf & _
+            TrimAllByRef(lsScript)
+            lsScript = lsScript & vbCrLf & vbCrLf & _
                "If DialogForm(sCaption$, sParams$) Then" & vbCrLf & _
                "" & vbTab & "' print ReturnGet(0)" & vbCrLf & _
                "" & vbTab & "' print ReturnGet(1)" & vbCrLf & _
                "" & vbTab & "' print ReturnGet(2)" & vbCrLf & _
                "End If" & vbCrLf
             ' Shared slot 0 carries the script text to the script editor opened by the callback.
-            AppSharedSet(0, lsKey)
+            AppSharedSet(0, lsScript)
             Me.Cursor = Cursors.Default
             'Pubblico il form direttamente nella work area attiva
             CallBack_ScriptCommand(Me, AppScriptCommandEventEnum.EditScript, "(scripteditor)")
@@ -560,7 +560,7 @@ Partial Friend Class frmDesignForm
       Dim lsControlType$
       ' Type names are wrapped in commas and matched case-insensitively, so a type is excluded
       ' only if its whole name is in this list.
-      Dim lsNoRecursive$ = ",Form,DorvadexNavigator,TabPage,Button,Label,DorvadexHeader,"
+      Dim lsTypesSkipped$ = ",Form,DorvadexNavigator,TabPage,Button,Label,DorvadexHeader,"
       Dim lsScript$
 
       If mNavigator Is Nothing OrElse _
@@ -578,7 +578,7 @@ Partial Friend Class frmDesignForm
       For Each lsItem In mdControls.Keys
          loControl = mdControls(lsItem)
          lsControlType = "," & loControl.GetType.Name & ","
-         If InStr(lsNoRecursive, lsControlType, CompareMethod.Text) Then
+         If InStr(lsTypesSkipped, lsControlType, CompareMethod.Text) Then
             Continue For
          End If
          lsScript &= vbCrLf & "' " & lsItem
@@ -590,7 +590,7 @@ Partial Friend Class frmDesignForm
       For Each lsItem In mdControls.Keys
          loControl = mdControls(lsItem)
          lsControlType = "," & loControl.GetType.Name & ","
-         If InStr(lsNoRecursive, lsControlType, CompareMethod.Text) Then
+         If InStr(lsTypesSkipped, lsControlType, CompareMethod.Text) Then
             Continue For
          End If
          lsScript &= vbCrLf & _
@@ -603,7 +603,7 @@ Partial Friend Class frmDesignForm
       For Each lsItem In mdControls.Keys
          loControl = mdControls(lsItem)
          lsControlType = "," & loControl.GetType.Name & ","
-         If InStr(lsNoRecursive, lsControlType, CompareMethod.Text) Then
+         If InStr(lsTypesSkipped, lsControlType, CompareMethod.Text) Then
             Continue For
          End If
          lsScript &= vbCrLf & _

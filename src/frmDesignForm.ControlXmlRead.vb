@@ -28,7 +28,7 @@ Partial Friend Class frmDesignForm
         Dim ldDataControl As New Specialized.StringDictionary
         Dim loPropInfo As Reflection.PropertyInfo
         Dim loTypeConverter As TypeConverter
-        Dim lsDiagLog As New System.Text.StringBuilder
+        Dim lsAttributeOrder As New System.Text.StringBuilder
 
 
         'legge tutti gli attributi della property ritenuta valida
@@ -60,8 +60,8 @@ Partial Friend Class frmDesignForm
                 ldDataControl.Add(lsPropertyName, lsValue)
                 ' This records the attribute order, because the dictionary does not keep it.
                 ' Properties are later applied in this order.
-                lsDiagLog.Append(",")
-                lsDiagLog.Append(lsPropertyName)
+                lsAttributeOrder.Append(",")
+                lsAttributeOrder.Append(lsPropertyName)
             End If
         Next
 
@@ -114,7 +114,7 @@ Partial Friend Class frmDesignForm
 
         ' Mid drops the leading comma. Parent is already set, so parent-dependent checks below see
         ' it.
-        For Each lsPropertyName In Mid(lsDiagLog.ToString, 2).Split(",")
+        For Each lsPropertyName In Mid(lsAttributeOrder.ToString, 2).Split(",")
 
             ' The name was already given to CreateComponent.
             If lsPropertyName.ToLower = "name" Then Continue For
@@ -223,7 +223,7 @@ Partial Friend Class frmDesignForm
         Next lsPropertyName
 
         ldDataControl = Nothing
-        lsDiagLog = Nothing
+        lsAttributeOrder = Nothing
 
         Return lo
 

@@ -115,13 +115,13 @@ Partial Friend Class frmDesignForm
     ''' ",Text," matches only whole names. A repeated ItemType makes Add throw.
     ''' </summary>
     Private Sub PropertiesRW()
-        Dim cmdRd As SqlDataReader = Nothing
+        Dim rsData As SqlDataReader = Nothing
 
         mdPropertiesRW = New Specialized.StringDictionary
         Try
-            If DbReaderOpen(cmdRd, AppDatabaseEnum.Main, "dbo.[uspSystemFormSaveXML]", False) Then
-                Do While cmdRd.Read
-                    With cmdRd
+            If DbReaderOpen(rsData, AppDatabaseEnum.Main, "dbo.[uspSystemFormSaveXML]", False) Then
+                Do While rsData.Read
+                    With rsData
                         Dim key As String = CvStr(!ItemType.ToString(), False)
                         Dim value As String = CvStr(!ItemProperties.ToString(), False)
                         value = Replace(value, " ", "")
@@ -131,7 +131,7 @@ Partial Friend Class frmDesignForm
                 Loop
             End If
         Finally
-            DbReaderClose(cmdRd)
+            DbReaderClose(rsData)
         End Try
     End Sub
     ''' <summary>

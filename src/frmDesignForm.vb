@@ -164,7 +164,7 @@ Partial Class frmDesignForm
     lblDFormSize.Text = "W: " & mDForm.Width.ToString & " H: " & mDForm.Height.ToString
   End Sub
 
-  Private Sub KNavigator_MouseMove(sender As Object, e As MouseEventArgs) Handles mNavigator.MouseMove
+  Private Sub mNavigator_MouseMove(sender As Object, e As MouseEventArgs) Handles mNavigator.MouseMove
     lblDFormMouse.Text = "X: " & e.X.ToString & " Y: " & e.Y.ToString
   End Sub
 
@@ -298,15 +298,15 @@ Partial Class frmDesignForm
 
 #Region " cmbSelected "
   Private Sub cmbSelected_DropDownClosed(sender As Object, e As System.EventArgs) Handles cmbSelected.DropDownClosed
-    Dim psControlName As String
-    psControlName = cmbSelected.Text
-    If Len(psControlName) Then
+    Dim sControlName As String
+    sControlName = cmbSelected.Text
+    If Len(sControlName) Then
       ' Only names known to the designer can be selected. Typed or stale text is ignored.
-      If mdControls.ContainsKey(psControlName) Then
+      If mdControls.ContainsKey(sControlName) Then
         Dim selService As ISelectionService = DirectCast(serviceContainer.GetService(GetType(ISelectionService)), ISelectionService)
 
         Dim objects(0) As Object
-        objects(0) = mdControls.Item(psControlName)
+        objects(0) = mdControls.Item(sControlName)
 
         selService.SetSelectedComponents(objects)
       End If
@@ -491,7 +491,7 @@ Partial Class frmDesignForm
                                       ByVal objName As String,
                                       ByVal objCaption As String,
                                       ByVal objEditTypeID As Integer,
-                                      ByVal objMaxLenght As Integer,
+                                      ByVal objMaxLength As Integer,
                                       ByVal objQTable As String,
                                       ByVal objDefault As String,
                                       ByVal objTop As Integer,
@@ -595,7 +595,7 @@ Partial Class frmDesignForm
                 .Width = objWidth
                 Dim iMax As Int32
 
-                iMax = objMaxLenght
+                iMax = objMaxLength
                 ' A zero maximum length keeps the text box default. Any other value is applied.
                 If iMax Then
                   .MaxLength = iMax

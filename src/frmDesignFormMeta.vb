@@ -6,7 +6,7 @@ Public Class frmDesignFormMeta
     '
     ' Definizioni eventi
     '
-    Friend Event AddOnPage(ByVal objAddStartEnd As Integer, ByVal objName As String, ByVal objCaption As String, ByVal objEditTypeID As Integer, ByVal objMaxLenght As Integer, ByVal objQTable As String, ByVal objDefault As String, ByVal objTop As Integer, ByVal objLeft As Integer, ByVal objWidth As Integer)
+    Friend Event AddOnPage(ByVal objAddStartEnd As Integer, ByVal objName As String, ByVal objCaption As String, ByVal objEditTypeID As Integer, ByVal objMaxLength As Integer, ByVal objQTable As String, ByVal objDefault As String, ByVal objTop As Integer, ByVal objLeft As Integer, ByVal objWidth As Integer)
 
     '
     ' Definizioni variabili private
@@ -26,32 +26,32 @@ Public Class frmDesignFormMeta
     ''' </summary>
     Private Sub cmdAddOnPage_Click(sender As Object, e As EventArgs) Handles cmdAddOnPage.Click
         Dim n As Integer
-        Dim oStrName As String
-        Dim oStrCaption As String
-        Dim oEditTypeID As Integer
-        Dim oMaxLenght As Integer
-        Dim oQTable As String
-        Dim oDefault As String
-        Dim oBookMarks As Integer = tgData.SelectedRows.Count
-        Dim oMaxWidth As Integer
+        Dim sName As String
+        Dim sCaption As String
+        Dim iEditTypeID As Integer
+        Dim iMaxLength As Integer
+        Dim sQTable As String
+        Dim sDefault As String
+        Dim iSelectedRows As Integer = tgData.SelectedRows.Count
+        Dim iWidth As Integer
 
-        If oBookMarks = 0 Then Exit Sub
-        Dim lngTopStart As Integer = Val_integer(txtStartTop.Text)
-        Dim lngLeftStart As Integer = Val_integer(txtStartLeft.Text)
-        Dim lngSpace As Integer = Val_integer(txtSpace.Text)
+        If iSelectedRows = 0 Then Exit Sub
+        Dim iTopStart As Integer = Val_integer(txtStartTop.Text)
+        Dim iLeftStart As Integer = Val_integer(txtStartLeft.Text)
+        Dim iSpace As Integer = Val_integer(txtSpace.Text)
         Dim intXColumn As Integer = Val_integer(txtXColumn.Text)
-        Dim bElementoHei As Integer
-        Dim bElementoLeft As Integer
+        Dim iElementoTop As Integer
+        Dim iElementoLeft As Integer
         '
-        bElementoHei = lngTopStart
-        bElementoLeft = lngLeftStart
+        iElementoTop = iTopStart
+        iElementoLeft = iLeftStart
         '
         ' Default iniziali
         '
-        If bElementoHei <= 4 Then bElementoHei = 4
-        If bElementoLeft <= 4 Then bElementoLeft = 4
+        If iElementoTop <= 4 Then iElementoTop = 4
+        If iElementoLeft <= 4 Then iElementoLeft = 4
         ' A spacing under 6 is replaced by the default 26, not raised to 6.
-        If lngSpace < 6 Then lngSpace = 26
+        If iSpace < 6 Then iSpace = 26
         ' Anything up to 1 falls back to 15, which also keeps the Mod below from dividing by zero.
         If intXColumn <= 1 Then intXColumn = 15
         '
@@ -59,7 +59,7 @@ Public Class frmDesignFormMeta
         ' --- Inizio transazione
         RaiseEvent AddOnPage(1, "", "", 0, 0, "", "", 0, 0, 0)
         ' ---
-        For n = 0 To oBookMarks - 1
+        For n = 0 To iSelectedRows - 1
             '
             ' Se è multiplo l'indicatore intX deve tornare a 1 e cambio la riga
             '
@@ -67,43 +67,43 @@ Public Class frmDesignFormMeta
                 ' The shift runs before item n is placed, so with the default 15 the 15th, 30th
                 ' and later picked fields open a new column 240 pixels further right, back at the
                 ' starting top.
-                bElementoLeft += 240
-                bElementoHei = Math.Max(lngTopStart, 4)
+                iElementoLeft += 240
+                iElementoTop = Math.Max(iTopStart, 4)
             End If
             Try
                 ' Moving the bookmark makes that selected row current, so the column Text reads
                 ' below return its values.
                 tgData.Bookmark = tgData.SelectedRows(n)
                 '
-                oStrName = CvStr(tgData.Columns("FieldName").Text)
-                oStrCaption = CvStr(tgData.Columns("FieldCaption").Text)
-                oEditTypeID = CvInt(tgData.Columns("FieldEditID").Text)
-                oMaxLenght = CvInt(tgData.Columns("FieldChars").Text)
-                oQTable = CvStr(tgData.Columns("FieldQtScript").Text)
-                oDefault = CvStr(tgData.Columns("FieldDefault").Text)
-                oMaxWidth = CvInt(tgData.Columns("FieldWidth").Text)
+                sName = CvStr(tgData.Columns("FieldName").Text)
+                sCaption = CvStr(tgData.Columns("FieldCaption").Text)
+                iEditTypeID = CvInt(tgData.Columns("FieldEditID").Text)
+                iMaxLength = CvInt(tgData.Columns("FieldChars").Text)
+                sQTable = CvStr(tgData.Columns("FieldQtScript").Text)
+                sDefault = CvStr(tgData.Columns("FieldDefault").Text)
+                iWidth = CvInt(tgData.Columns("FieldWidth").Text)
                 ' A zero or unreadable width falls back to 80 pixels.
-                If oMaxWidth <= 0 Then oMaxWidth = 80
+                If iWidth <= 0 Then iWidth = 80
                 '
-                If Len(oQTable) <> 0 Then
+                If Len(sQTable) <> 0 Then
                     'Default.ShowQT|My_tmpTable.FULLTEXT
                     '
-                    TrimAllByRef(oQTable)
+                    TrimAllByRef(sQTable)
                     ' Only a script starting with ShowQT keeps a lookup, with the prefix and
                     ' quotes removed: ShowQT "Tab" becomes Tab. Anything else is sent as empty.
-                    If oQTable.StartsWith("ShowQT", StringComparison.CurrentCultureIgnoreCase) Then
-                        oQTable = Replace(oQTable, "ShowQT", "")
-                        oQTable = Replace(oQTable, """", "")
-                        oQTable = oQTable.Trim
+                    If sQTable.StartsWith("ShowQT", StringComparison.CurrentCultureIgnoreCase) Then
+                        sQTable = Replace(sQTable, "ShowQT", "")
+                        sQTable = Replace(sQTable, """", "")
+                        sQTable = sQTable.Trim
                     Else
-                        oQTable = ""
+                        sQTable = ""
                     End If
                 End If
             '
             ' ==================================================
-                RaiseEvent AddOnPage(0, oStrName, oStrCaption, oEditTypeID, oMaxLenght, oQTable, oDefault, bElementoHei, bElementoLeft, oMaxWidth)
+                RaiseEvent AddOnPage(0, sName, sCaption, iEditTypeID, iMaxLength, sQTable, sDefault, iElementoTop, iElementoLeft, iWidth)
                 '
-                bElementoHei += lngSpace
+                iElementoTop += iSpace
                 '
             Catch ex As Exception
                 ' A failing row is reported and skipped without advancing the top, and the closing

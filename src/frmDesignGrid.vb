@@ -13,12 +13,12 @@ Partial Public Class frmDesignGrid
         Me.txtDataIndex.Text = piDataIndex.ToString
         Me.txtDbCustom.Text = psDbCustom
         If Len(psFormName) Then
-            Dim ldXml = CStr(DbRead(Me, "dbo.[uspSystemForm_XML_read]", AppConvertAsEnum.String, piLayoutID, psFormName, piDataIndex, psDbCustom))
-            If Len(ldXml) Then
+            Dim lsXml = CStr(DbRead(Me, "dbo.[uspSystemForm_XML_read]", AppConvertAsEnum.String, piLayoutID, psFormName, piDataIndex, psDbCustom))
+            If Len(lsXml) Then
                 Try
                     ' Bytes are UTF-8, the same encoding GridLayoutSave uses to write the XML, so
                     ' a stored layout reads back unchanged.
-                    Using stream = New MemoryStream(Encoding.UTF8.GetBytes(ldXml))
+                    Using stream = New MemoryStream(Encoding.UTF8.GetBytes(lsXml))
                         tgDesign.LoadLayout(stream)
                     End Using
                 Catch ex As Exception
@@ -33,12 +33,12 @@ Partial Public Class frmDesignGrid
         Me.propertyGrid1.SelectedObject = tgDesign
         MyBase.Show()
     End Sub
-    Private Sub stripMenu_ItemClicked(sender As Object, suo As ToolStripItemClickedEventArgs) Handles stripMenu.ItemClicked
+    Private Sub stripMenu_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles stripMenu.ItemClicked
         Dim lsTag As String
         Try
             ' Items whose Tag is not a string are ignored. Text boxes, the label and the separator
             ' have no Tag, so they stop at the empty check.
-            lsTag = CStr(suo.ClickedItem.Tag)
+            lsTag = CStr(e.ClickedItem.Tag)
         Catch ex As Exception
             Return
         End Try

@@ -8,10 +8,10 @@ Friend Class frmDesignObject
     Friend Sub Go(ByRef poOwnerForm As Form, _
                   ByRef poSelectedObject As Object)
         '
-        Dim Name As String
+        Dim sName As String
         '
-        Name = poSelectedObject.Name
-        Me.Text = "Proprietà " & Name
+        sName = poSelectedObject.Name
+        Me.Text = "Proprietà " & sName
         Me.PGrid.SelectedObject = poSelectedObject
         StartPosition = Windows.Forms.FormStartPosition.CenterScreen
         MinimizeBox = False
