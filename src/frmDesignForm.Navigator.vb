@@ -108,7 +108,7 @@ Partial Friend Class frmDesignForm
 #End Region
 
 
-#Region " Codice in costruzione "
+#Region " Property lists and defaults "
     ''' <summary>
     ''' Builds a case-insensitive map from item type to its property list. Spaces are removed and
     ''' commas added at both ends, so " Text, Width" becomes ",Text,Width," and a search for

@@ -31,9 +31,6 @@ Partial Class frmDesignForm
   Private mcAddOnPageAdded As Collection
 #End Region
 
-#Region " controls "
-#End Region
-
 #Region " call "
   ''' <summary>
   ''' Loads the named form for design. It reads the form type and help text, decides whether edit
@@ -100,7 +97,7 @@ Partial Class frmDesignForm
 #Region " init "
   Private Sub Initialize()
 
-#Region " style tree "
+#Region " design host "
     ' Create the DME that will act as the design-time environment.
     serviceContainer = New ServiceContainer
 
@@ -167,18 +164,6 @@ Partial Class frmDesignForm
   Private Sub mNavigator_MouseMove(sender As Object, e As MouseEventArgs) Handles mNavigator.MouseMove
     lblDFormMouse.Text = "X: " & e.X.ToString & " Y: " & e.Y.ToString
   End Sub
-
-#End Region
-
-#Region " Grid "
-
-#End Region
-
-#Region " (T)ree "
-
-#End Region
-
-#Region " (T)ree TreeView Grid Kardex (G)rafico "
 
 #End Region
 
